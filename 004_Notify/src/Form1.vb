@@ -7,6 +7,7 @@ Public Class Form1
         InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call
+        Me.ShowInTaskbar = False 'Remove from taskbar
 
     End Sub
 
@@ -51,7 +52,6 @@ Public Class Form1
 
 
         Me.TopMost = False
-        Me.ShowInTaskbar = False 'Remove from taskbar
         Me.FormBorderStyle = FormBorderStyle.None
 
         topScreen = 0

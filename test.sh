@@ -1,0 +1,16 @@
+#!/usr/bin/env bash
+# Builds every part of the suite and runs all tests under Mono inside a virtual X display.
+set -uo pipefail
+cd "$(dirname "$0")"
+dotnet build tests/PelnoMex.Tests -nologo -v q || exit 1
+runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
+export MONO_IOMAP=all
+xvfb-run -a -s "-screen 0 1024x768x24" mono "$runner" tests/PelnoMex.Tests/bin/Debug/PelnoMex.Tests.dll \
+    -noappdomain -xml tests/results.xml
+rc=$?
+python3 - <<'PY'
+import xml.etree.ElementTree as E
+a = E.parse("tests/results.xml").getroot().find("assembly")
+print(f"{a.get('passed')} passed, {a.get('failed')} failed, {a.get('skipped')} skipped")
+PY
+exit $rc
