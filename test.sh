@@ -4,7 +4,9 @@ set -uo pipefail
 cd "$(dirname "$0")"
 dotnet build tests/PelnoMex.Tests -nologo -v q || exit 1
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
-export MONO_IOMAP=all
+# Paths with backslashes work; the registry and the event log the tests write stay in a scratch folder.
+scratch=$(mktemp -d)
+export MONO_IOMAP=all MONO_REGISTRY_PATH="$scratch/registry" MONO_EVENTLOG_TYPE="local:$scratch/eventlog"
 xvfb-run -a -s "-screen 0 1024x768x24" mono "$runner" tests/PelnoMex.Tests/bin/Debug/PelnoMex.Tests.dll \
     -noappdomain -xml tests/results.xml
 rc=$?

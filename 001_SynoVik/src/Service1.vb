@@ -340,7 +340,7 @@ Public Class Service1
                 Try
                     Helper = New System.Diagnostics.Process()
                     Helper.StartInfo.FileName = Me.FinderLocation + "\" + "jwFinderSvc.exe"
-                    Helper.StartInfo.UseShellExecute = False
+                    Helper.StartInfo.UseShellExecute = True
                     Helper.StartInfo.WindowStyle = ProcessWindowStyle.Normal
                     Helper.StartInfo.WorkingDirectory = Me.FinderLocation
                     Helper.Start()
