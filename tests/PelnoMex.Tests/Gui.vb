@@ -1,20 +1,108 @@
+Imports System.Reflection
 Imports System.Threading
 
 ''' <summary>
-''' Runs a form's message loop as its program would, on a single-threaded apartment thread.
+''' Runs a program's window on a thread of its own, as its program would, and lets a test act on
+''' it there. Message boxes it shows are recorded and answered OK.
 ''' </summary>
-Public Module Gui
+Public Class Gui
+    Implements IDisposable
 
-    ''' <summary>
-    ''' Starts Application.Run on the form and returns True when the loop has ended by itself
-    ''' within the time given.
-    ''' </summary>
-    Public Function Run(ByVal form As Form, ByVal milliseconds As Integer) As Boolean
-        Dim uiThread As New Thread(Sub() Application.Run(form))
+    Public Form As Form
+    Public ReadOnly Messages As New List(Of String)
+    Private ReadOnly uiThread As Thread
+    Private ReadOnly shown As New ManualResetEvent(False)
+
+    Public Sub New(ByVal create As Func(Of Form))
+        uiThread = New Thread(Sub()
+                                  Dim watcher As New Windows.Forms.Timer With {.Interval = 50}
+                                  AddHandler watcher.Tick, AddressOf AnswerMessageBoxes
+                                  watcher.Start()
+                                  Form = create()
+                                  AddHandler Form.Shown, Sub() shown.Set()
+                                  Application.Run(Form)
+                                  watcher.Dispose()
+                                  shown.Set()
+                              End Sub)
         uiThread.SetApartmentState(ApartmentState.STA)
         uiThread.IsBackground = True
         uiThread.Start()
+        shown.WaitOne(30000)
+    End Sub
+
+    Private Sub AnswerMessageBoxes(ByVal sender As Object, ByVal e As EventArgs)
+        For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+            SyncLock Messages
+                Messages.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
+            End SyncLock
+            box.DialogResult = DialogResult.OK
+        Next
+    End Sub
+
+    ''' <summary>Runs code on the window's thread and returns its result.</summary>
+    Public Function [Do](Of T)(ByVal code As Func(Of T)) As T
+        Return CType(Form.Invoke(code), T)
+    End Function
+
+    Public Sub [Do](ByVal code As Action)
+        Form.Invoke(code)
+    End Sub
+
+    ''' <summary>Clicks a control that the window or one of its pages holds, by name.</summary>
+    Public Sub Click(ByVal page As Control, ByVal name As String)
+        [Do](Sub() CType(page.Controls(name), Button).PerformClick())
+    End Sub
+
+    ''' <summary>True once the condition, checked on the window's thread, holds; False after 20 s.</summary>
+    Public Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal milliseconds As Integer = 20000) As Boolean
+        Dim watch As Stopwatch = Stopwatch.StartNew()
+        While watch.ElapsedMilliseconds < milliseconds
+            If Ended(0) Then Return False
+            Try
+                If [Do](condition) Then Return True
+            Catch ex As ObjectDisposedException
+            Catch ex As InvalidOperationException
+            End Try
+            Thread.Sleep(50)
+        End While
+        Return False
+    End Function
+
+    Public Function MessageShown(ByVal part As String) As Boolean
+        SyncLock Messages
+            Return Messages.Any(Function(m) m.Contains(part))
+        End SyncLock
+    End Function
+
+    ''' <summary>True when the program's message loop has ended within the time given.</summary>
+    Public Function Ended(ByVal milliseconds As Integer) As Boolean
         Return uiThread.Join(milliseconds)
     End Function
 
-End Module
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not Ended(0) Then
+            Try
+                Form.BeginInvoke(New MethodInvoker(AddressOf Application.ExitThread))
+            Catch ex As InvalidOperationException
+            End Try
+            Ended(10000)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Puts back the Shared fields of the given classes (the pages' single instances, the choices
+    ''' they share) as they were the first time this was called, so each test starts the program anew.
+    ''' </summary>
+    Public Shared Sub ResetShared(ByVal ParamArray types() As Type)
+        For Each type As Type In types
+            Dim fields As FieldInfo() = type.GetFields(BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic).Where(Function(f) Not f.IsLiteral AndAlso Not f.IsInitOnly).ToArray()
+            If Not initial.ContainsKey(type) Then initial(type) = fields.Select(Function(f) f.GetValue(Nothing)).ToArray()
+            For i As Integer = 0 To fields.Length - 1
+                fields(i).SetValue(Nothing, initial(type)(i))
+            Next
+        Next
+    End Sub
+
+    Private Shared ReadOnly initial As New Dictionary(Of Type, Object())
+
+End Class
