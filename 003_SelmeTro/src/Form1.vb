@@ -441,7 +441,7 @@ Public Class MainForm
 End Class
 
 Public Class theForms
-    Public Shared MainForm As Form
+    Public Shared MainForm As MainForm
     Public Shared ExitScreen As Form
     Public Shared Agreement As Panel
     Public Shared Welcome As Panel
