@@ -34,9 +34,10 @@ Namespace System.ServiceProcess
         Public Sub Start()
             Dim image As String = ImagePath()
             If ProcessId() > 0 Then Throw New InvalidOperationException("An instance of the service " & name & " is already running.")
-            Dim host As New ProcessStartInfo("mono-service", String.Format("-l:""{0}"" -d:""{1}"" ""{2}""", LockFile, IO.Path.GetDirectoryName(image), image))
+            ' Not as a daemon: the service stays a child of this process, which reaps it when it ends.
+            Dim host As New ProcessStartInfo("mono-service", String.Format("--no-daemon -l:""{0}"" -d:""{1}"" ""{2}""", LockFile, IO.Path.GetDirectoryName(image), image))
             host.UseShellExecute = False
-            Process.Start(host).WaitForExit()
+            Process.Start(host)
         End Sub
 
         ''' <summary>Sends the service's process SIGTERM, on which mono-service calls OnStop.</summary>

@@ -12,15 +12,24 @@ Public Class Gui
     Public ReadOnly Messages As New List(Of String)
     Private ReadOnly uiThread As Thread
     Private ReadOnly shown As New ManualResetEvent(False)
+    ''' <summary>A control of the window's thread that outlives the window, to end its message loop.</summary>
+    Private pump As Control
 
     Public Sub New(ByVal create As Func(Of Form))
         uiThread = New Thread(Sub()
                                   Dim watcher As New Windows.Forms.Timer With {.Interval = 50}
                                   AddHandler watcher.Tick, AddressOf AnswerMessageBoxes
                                   watcher.Start()
+                                  pump = New Control()
+                                  pump.CreateControl()
                                   Form = create()
-                                  AddHandler Form.Shown, Sub() shown.Set()
+                                  ' A desktop's window manager activates a window it shows; bare Xvfb has none.
+                                  AddHandler Form.Shown, Sub()
+                                                             GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Form, {EventArgs.Empty})
+                                                             shown.Set()
+                                                         End Sub
                                   Application.Run(Form)
+                                  Form.Dispose()
                                   watcher.Dispose()
                                   shown.Set()
                               End Sub)
@@ -30,7 +39,14 @@ Public Class Gui
         shown.WaitOne(30000)
     End Sub
 
+    Private ReadOnly seen As New HashSet(Of Form)
+
     Private Sub AnswerMessageBoxes(ByVal sender As Object, ByVal e As EventArgs)
+        For Each window As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot Form AndAlso f.GetType().Name <> "MessageBoxForm" AndAlso seen.Add(f)).ToList()
+            SyncLock Messages
+                Messages.AddRange(window.Controls.OfType(Of Label)().Select(Function(l) l.Text))
+            End SyncLock
+        Next
         For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
             SyncLock Messages
                 Messages.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
@@ -51,6 +67,11 @@ Public Class Gui
     ''' <summary>Clicks a control that the window or one of its pages holds, by name.</summary>
     Public Sub Click(ByVal page As Control, ByVal name As String)
         [Do](Sub() CType(page.Controls(name), Button).PerformClick())
+    End Sub
+
+    ''' <summary>Calls a control's protected On... method on the window's thread, as a user's action would.</summary>
+    Public Sub Raise(ByVal target As Object, ByVal method As String, ByVal e As EventArgs)
+        [Do](Sub() target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(target, {e}))
     End Sub
 
     ''' <summary>True once the condition, checked on the window's thread, holds; False after 20 s.</summary>
@@ -80,12 +101,14 @@ Public Class Gui
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        ' Two threads pumping the X display at once break Mono's driver, so a loop that is still
+        ' running ends here; one that lost its quit message to Mono is aborted.
         If Not Ended(0) Then
-            Try
-                Form.BeginInvoke(New MethodInvoker(AddressOf Application.ExitThread))
-            Catch ex As InvalidOperationException
-            End Try
-            Ended(10000)
+            pump.BeginInvoke(New MethodInvoker(AddressOf Application.ExitThread))
+            If Not Ended(5000) Then
+                uiThread.Abort()
+                Ended(5000)
+            End If
         End If
     End Sub
 

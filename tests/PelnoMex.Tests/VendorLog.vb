@@ -11,6 +11,11 @@ Public Module VendorLog
         Return log
     End Function
 
+    ''' <summary>The runs the log holds once it mentions the expected program, a line each.</summary>
+    Public Function Runs(ByVal log As String, ByVal expected As String) As String()
+        Return WaitFor(log, expected).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+    End Function
+
     ''' <summary>
     ''' The log's text once it mentions the expected program, or after 20 s. A second more lets the
     ''' program end: the service's process scans throw on a process that ends while they read it.

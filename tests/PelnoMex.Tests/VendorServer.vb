@@ -9,6 +9,8 @@ Public Module VendorServer
 
     Public ReadOnly Feedback As String = IO.Path.Combine(IO.Path.GetTempPath(), "pelnomex-feedback-test")
     Private server As Process
+    ''' <summary>The requests the server has answered, each with its status, as it logs them.</summary>
+    Public ReadOnly Requests As New List(Of String)
 
     Public Sub Start()
         If server IsNot Nothing Then Return
@@ -19,7 +21,15 @@ Public Module VendorServer
         If IO.Directory.Exists(Feedback) Then IO.Directory.Delete(Feedback, True)
         Dim program As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(VendorServer).Assembly.Location), "VendorServer.exe")
         server = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" {1} ""{2}""", program, port, Feedback)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        server.StandardOutput.ReadLine()
+        Dim listening As New Threading.ManualResetEvent(False)
+        AddHandler server.OutputDataReceived, Sub(sender, e)
+                                                  SyncLock Requests
+                                                      Requests.Add(e.Data)
+                                                  End SyncLock
+                                                  listening.Set()
+                                              End Sub
+        server.BeginOutputReadLine()
+        listening.WaitOne(20000)
         AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() server.Kill()
         Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" & port)
     End Sub

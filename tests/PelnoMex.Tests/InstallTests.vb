@@ -1,0 +1,151 @@
+Imports Microsoft.Win32
+Imports SelmeTro
+
+''' <summary>The Install page as MainForm hosts it, against the vendor server stand-in.</summary>
+Public Class InstallTests
+    Implements IDisposable
+
+    Private Const Common As String = "/usr/share/PelnoMex"
+    Private Const Installer As String = Common & "/Installer"
+    Private Shared ReadOnly Output As String = IO.Path.GetDirectoryName(VendorLog.Program)
+    Private ReadOnly log As String
+
+    Public Sub New()
+        Gui.ResetShared(GetType(MainForm), GetType(theForms), GetType(Welcome), GetType(Agreement), GetType(Options), GetType(Registeration), GetType(Install), GetType(Finish))
+        VendorServer.Start()
+        Environment.SetEnvironmentVariable("PELNOMEX_WINDIR", ServiceInstallTests.WindowsFolder)
+        For Each folder As String In {Common, "/PelnoMex"}
+            If IO.Directory.Exists(folder) Then IO.Directory.Delete(folder, True)
+        Next
+        ' What the installer finds in its folder, as 003_SelmeTro/start.sh stages it.
+        IO.Directory.CreateDirectory(Installer)
+        IO.File.Copy(Output & "/SynoVik.exe", Installer & "/SynoVikTemp.exe")
+        For Each part As String In {"SynoVik.exe.config", "PelnoMex.Stubs.Management.dll", "libpelnowinapi.so", "wmi-repository.xml"}
+            IO.File.Copy(Output & "/" & part, Common & "/" & part)
+        Next
+        For Each part As String In IO.Directory.GetFiles(Output, "System.*.dll")
+            IO.File.Copy(part, Installer & "/" & IO.Path.GetFileName(part))
+        Next
+        IO.File.Copy(Output & "/Notify.exe", Installer & "/Notify1.exe")
+        IO.File.Copy(Output & "/Notify.exe.config", Installer & "/Notify1.exe.config")
+        IO.File.Copy(VendorLog.Program, Installer & "/PelnoMexIE.exe")
+        ' Started from a path with backslashes, Mono does not find a program's folder: MONO_PATH does.
+        Environment.SetEnvironmentVariable("MONO_PATH", Installer)
+        log = VendorLog.Start()
+        MainForm.Helper = "Skipped"
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\PelnoMex", False)
+    End Sub
+
+    ''' <summary>Starts the installer and shows the Install page, as Options or Registeration do.</summary>
+    Private Shared Function Installing() As Gui
+        Dim ui As New Gui(Function() New MainForm())
+        ' As after Options or Registeration: the window has faded in before the page is shown.
+        Assert.True(ui.WaitFor(Function() ui.Form.Opacity = 1))
+        ui.Do(Sub()
+                  ui.Form.Controls("Panel1").Controls.Clear()
+                  ui.Form.Controls("Panel1").Controls.Add(Install.GetInstance())
+              End Sub)
+        Return ui
+    End Function
+
+    Private Shared Function Finished(ByVal ui As Gui) As Boolean
+        Return ui.WaitFor(Function() ui.Form.Controls("Panel1").Controls.Contains(Finish.GetInstance()) AndAlso ui.Form.Opacity = 1, 60000)
+    End Function
+
+    <Fact>
+    Public Sub FinderAndHelperAreDownloadedExpandedAndSetUp()
+        MainForm.OfflineDirectory = "Install"
+        MainForm.Helper = "Install"
+        MainForm.CountryURL = "http://download.hotspot.example/finder/1/3/finderdb.zip"
+        MainForm.SelectedCountry = "Germany"
+        MainForm.HelperAcive = "1"
+        MainForm.PelnoMexID = "traveller"
+        MainForm.PelnoMexPassword = "secret"
+        Using ui As Gui = Installing()
+            Assert.True(Finished(ui))
+            Dim listed As String() = ui.Do(Function() Finish.GetInstance().Controls.OfType(Of Label)().Select(Function(l) l.Text).ToArray())
+            Assert.Contains(Chr(187) & "   PelnoMex Hotspot Helper", listed)
+            Assert.Contains(Chr(187) & "   PelnoMex Wi-Fi Hotspot Finder", listed)
+        End Using
+        Dim cgi As String = Common & "/Hotspot Finder/cgi-bin/db"
+        Assert.Equal("PelnoMex hotspot database /finder/1/3/finderdb.zip", IO.File.ReadAllText(cgi & "/offline.db"))
+        Assert.True(IO.File.Exists(cgi & "/updatepref.db"))
+        Assert.Equal({"HotspotFinderSetup.exe", "jwEncryptDB.exe offline.db", "jwEncryptDB.exe updatepref.db", "jwFinderSvc.exe", "HotspotHelperSetup.exe /UN=traveller /PW=secret"},
+                     VendorLog.Runs(log, "HotspotHelperSetup"))
+        Assert.True(Running("Notify1.exe", True), "the Notify popup did not show")
+        ' The installer's process scans throw on a process that ends while they read it, so the
+        ' popup ends before the next test.
+        Assert.True(Running("Notify1.exe", False), "the Notify popup did not end")
+        Threading.Thread.Sleep(1000)
+    End Sub
+
+    <Fact>
+    Public Sub WithTheIEToolbarTheServiceIsInstalledAndStartedFirst()
+        MainForm.IEToolbar = "Install"
+        MainForm.Helper = "Install"
+        Dim controller As Object = Activator.CreateInstance(Type.GetType("System.ServiceProcess.ServiceController, PelnoMex.Stubs.ServiceProcess"), "PelnoMex")
+        Try
+            Using ui As Gui = Installing()
+                Assert.True(Finished(ui))
+            End Using
+            Using key As RegistryKey = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\PelnoMex")
+                Assert.Equal("PelnoMex Wi-Fi Service © 2006 - Version 092506", key.GetValue("Description"))
+            End Using
+            Assert.Equal("Running", controller.Status.ToString())
+            Assert.True(IO.File.Exists(Service.InfoFile))
+            Assert.Equal({"HotspotHelperSetup.exe", "PelnoMexIE.exe"}, VendorLog.Runs(log, "PelnoMexIE"))
+        Finally
+            controller.Stop()
+            controller.WaitForStatus(1)
+            ServiceInstallTests.InstallUtil(Common & "/SynoVik.exe", "/u")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ADownloadTheServerDoesNotHaveEndsTheProgram()
+        MainForm.Helper = "Install"
+        MainForm.HelperURL = "http://download.example/HelperInstaller/1.0/Missing.exe"
+        Using ui As Gui = Installing()
+            Assert.True(ui.Ended(20000))
+        End Using
+        SyncLock VendorServer.Requests
+            Assert.Contains("GET http://download.example/HelperInstaller/1.0/Missing.exe HTTP/1.1 404 Not Found", VendorServer.Requests)
+        End SyncLock
+    End Sub
+
+    <Fact>
+    Public Sub FinishWithTheBoxTickedStartsTheHelperAndEnds()
+        IO.Directory.CreateDirectory("/PelnoMex/Hotspot Helper")
+        IO.File.Copy(VendorLog.Program, "/PelnoMex/Hotspot Helper/PelnoMexHotspotHelper.exe")
+        MainForm.Helper = "Install"
+        Using ui As New Gui(Function() New MainForm())
+            Dim page As Finish = Finish.GetInstance()
+            ui.Do(Sub() ui.Form.Controls("Panel1").Controls.Add(page))
+            Assert.True(ui.Do(Function() CType(page.Controls("CheckBox1"), CheckBox).Checked))
+            ui.Click(page, "Button1")
+            Assert.True(ui.Ended(10000))
+        End Using
+        Assert.Equal({"PelnoMexHotspotHelper.exe"}, VendorLog.Runs(log, "PelnoMexHotspotHelper"))
+    End Sub
+
+    ''' <summary>True once whether a process runs the program (as mono runs it) is as expected, within 20 s.</summary>
+    Private Shared Function Running(ByVal program As String, ByVal expected As Boolean) As Boolean
+        Dim watch As Stopwatch = Stopwatch.StartNew()
+        While watch.ElapsedMilliseconds < 20000
+            Dim found As Boolean = False
+            For Each cmdline As String In IO.Directory.GetDirectories("/proc").Where(Function(d) IO.Path.GetFileName(d).All(AddressOf Char.IsDigit)).Select(Function(d) d & "/cmdline")
+                Try
+                    found = found OrElse IO.File.ReadAllText(cmdline).Contains(program)
+                Catch ex As IO.IOException
+                End Try
+            Next
+            If found = expected Then Return True
+            Threading.Thread.Sleep(100)
+        End While
+        Return False
+    End Function
+
+End Class
