@@ -24,5 +24,5 @@ port="${PELNOMEX_SERVER_PORT:-8082}"
 mono stubs/VendorServer/bin/Debug/VendorServer.exe "$port" &
 server=$!
 trap 'kill $server' EXIT
-export http_proxy="http://127.0.0.1:$port"
+export http_proxy="http://127.0.0.1:$port" MONO_PATH="$installer"
 mono 003_SelmeTro/src/bin/Debug/SelmeTro.exe
