@@ -49,10 +49,7 @@ Namespace System.Management
     Public Class ManagementBaseObject
         Private ReadOnly properties As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
 
-        Public ReadOnly Property ClassName As String
-
         Friend Sub New(ByVal element As XElement)
-            ClassName = CStr(element.Attribute("class"))
             For Each p As XElement In element.Elements("property")
                 properties(CStr(p.Attribute("name"))) = Repository.ValueOf(p)
             Next
@@ -86,12 +83,6 @@ Namespace System.Management
         Friend Sub New(ByVal items As List(Of ManagementObject))
             Me.items = items
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return items.Count
-            End Get
-        End Property
 
         Public Function GetEnumerator() As IEnumerator(Of ManagementObject) Implements IEnumerable(Of ManagementObject).GetEnumerator
             Return items.GetEnumerator()
