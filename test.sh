@@ -10,7 +10,9 @@ scratch=$(mktemp -d)
 cp -r "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48" "$scratch/runner"
 sed -i 's|<runtime>|<runtime><legacyUnhandledExceptionPolicy enabled="1" />|' "$scratch/runner/xunit.console.exe.config"
 runner="$scratch/runner/xunit.console.exe"
-export MONO_IOMAP=all MONO_REGISTRY_PATH="$scratch/registry" MONO_EVENTLOG_TYPE="local:$scratch/eventlog"
+# Temporary files go there too, among them the lock file (the service's process id) of the service
+# the tests start through the ServiceController stand-in.
+export MONO_IOMAP=all MONO_REGISTRY_PATH="$scratch/registry" MONO_EVENTLOG_TYPE="local:$scratch/eventlog" TMPDIR="$scratch"
 # A virtual X display of its own for the windows the tests open.
 display=90
 while [ -e /tmp/.X$display-lock ]; do display=$((display + 1)); done
@@ -22,7 +24,7 @@ rm -rf tests/results && mkdir -p tests/results
 for class in NotifyTests SynoVikTests ServiceInstallTests MelteRenTests SelmeTroTests InstallTests; do
     DISPLAY=:$display timeout 600 mono "$runner" tests/PelnoMex.Tests/bin/Debug/PelnoMex.Tests.dll -noappdomain \
         -class "PelnoMex.Tests.$class" -xml "tests/results/$class.xml"
-    pkill -f "mono-service.*PelnoMex" || true
+    [ -f "$scratch/PelnoMex.lock" ] && kill "$(cat "$scratch/PelnoMex.lock")" 2>/dev/null
 done
 kill $xvfb
 # The verdict is the runners' results files: Mono can abort a runner while it tears down, after

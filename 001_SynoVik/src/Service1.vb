@@ -888,7 +888,7 @@ Public Class Service1
         Dim arrProcess() As Process
         arrProcess = Process.GetProcessesByName(sAppName)
         Dim myProcess As Process
-        For Each myProcess In Process.GetProcesses
+        For Each myProcess In arrProcess
             If myProcess.ProcessName.ToString = sAppName Then
                 Return True
             End If
@@ -901,7 +901,7 @@ Public Class Service1
     ''' </summary>
     Public Function CheckRunningProcess(ByVal strProcess) As Boolean
         Dim objProcess As Process
-        For Each objProcess In Process.GetProcesses
+        For Each objProcess In Process.GetProcessesByName(strProcess)
             If UCase(objProcess.ProcessName) = UCase(strProcess) Then
                 CheckRunningProcess = True
                 Exit Function

@@ -290,7 +290,7 @@ Public Class Options
     ''' so strProcess must not include one.
     ''' </summary>
     Public Function KillRunningProcess(ByVal strProcess) As Object
-        For Each proc As Process In Process.GetProcesses
+        For Each proc As Process In Process.GetProcessesByName(strProcess)
             If UCase(proc.ProcessName) = UCase(strProcess) Then
                 proc.Kill()
             End If

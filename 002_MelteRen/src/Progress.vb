@@ -309,7 +309,7 @@ Public Class Progress
 
     Public Function KillRunningProcess(ByVal strProcess)
 
-        For Each clsProcess As Process In Process.GetProcesses()
+        For Each clsProcess As Process In Process.GetProcessesByName(strProcess)
 
             ' The match ignores case. ProcessName carries no ".exe", so names are passed without
             ' it.
@@ -323,7 +323,7 @@ Public Class Progress
 
     Public Function CheckRunningProcess(ByVal strProcess) As Boolean
 
-        For Each clsProcess As Process In Process.GetProcesses()
+        For Each clsProcess As Process In Process.GetProcessesByName(strProcess)
 
             If UCase(clsProcess.ProcessName) = UCase(strProcess) Then
 

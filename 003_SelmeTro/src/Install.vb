@@ -1150,7 +1150,7 @@ Public Class Install
     'Proceedure to close a running process
     Function KillRunningProcess(ByVal strProcess)
         Dim p As Process
-        For Each p In Process.GetProcesses
+        For Each p In Process.GetProcessesByName(strProcess)
             If UCase(p.ProcessName) = UCase(strProcess) Then
                 p.Kill()
             End If
@@ -1159,7 +1159,7 @@ Public Class Install
 
     Function CheckRunningProcess(ByVal strProcess) As Boolean
         Dim p As Process
-        For Each p In Process.GetProcesses
+        For Each p In Process.GetProcessesByName(strProcess)
             If UCase(p.ProcessName) = UCase(strProcess) Then
                 Return True
             End If

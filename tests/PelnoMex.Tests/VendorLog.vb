@@ -17,15 +17,13 @@ Public Module VendorLog
     End Function
 
     ''' <summary>
-    ''' The log's text once it mentions the expected program, or after 20 s. A second more lets the
-    ''' program end: the service's process scans throw on a process that ends while they read it.
+    ''' The log's text once it mentions the expected program, or after 20 s.
     ''' </summary>
     Public Function WaitFor(ByVal log As String, ByVal expected As String) As String
         Dim watch As Stopwatch = Stopwatch.StartNew()
         While Not IO.File.ReadAllText(log).Contains(expected) AndAlso watch.ElapsedMilliseconds < 20000
             Threading.Thread.Sleep(100)
         End While
-        Threading.Thread.Sleep(1000)
         Return IO.File.ReadAllText(log)
     End Function
 
