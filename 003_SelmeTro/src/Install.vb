@@ -948,6 +948,7 @@ Public Class Install
 
 #Region "PelnoMex Services"
     Public Sub FinishIt()
+        theForms.MainForm.Opacity = 1
         Timer2.Enabled = True
     End Sub
 

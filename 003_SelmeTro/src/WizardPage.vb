@@ -34,12 +34,18 @@ Public Class WizardPage
             FadeOut.Interval = FadeOut.Interval - 5
         End If
         ' The page swap happens only once the window is nearly invisible; the next page is added
-        ' before this one is removed, while Parent still names the host panel.
+        ' before this one is removed, while Parent still names the host panel. The fade-out ends
+        ' first, so it does not tick again while the next page's Load shows a message. The page
+        ' gets its window hidden and is then shown, so its Load runs once: Mono loads a page a
+        ' second time when the Load ends the program while the window is being made.
         If theForms.MainForm.Opacity < 0.15 Then
+            FadeOut.Enabled = False
             Dim host As Control = Parent
+            nextPage.Visible = False
             host.Controls.Add(nextPage)
             host.Controls.Remove(Me)
-            FadeOut.Enabled = False
+            Dim created As IntPtr = nextPage.Handle
+            nextPage.Visible = True
             FadeIn.Enabled = True
         End If
     End Sub

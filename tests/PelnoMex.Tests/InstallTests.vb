@@ -17,8 +17,10 @@ Public Class InstallTests
         For Each folder As String In {Common, "/PelnoMex"}
             If IO.Directory.Exists(folder) Then IO.Directory.Delete(folder, True)
         Next
-        ' What the installer finds in its folder, as 003_SelmeTro/start.sh stages it.
+        ' What the installer finds in its folders, as 003_SelmeTro/start.sh stages it.
         IO.Directory.CreateDirectory(Installer)
+        IO.Directory.CreateDirectory("/PelnoMex/Installer")
+        IO.File.WriteAllText("/PelnoMex/Installer/InstallerCountries.txt", "1|United States" & vbCrLf & "3|Germany" & vbCrLf)
         IO.File.Copy(Output & "/SynoVik.exe", Installer & "/SynoVikTemp.exe")
         For Each part As String In {"SynoVik.exe.config", "PelnoMex.Stubs.Management.dll", "libpelnowinapi.so", "wmi-repository.xml"}
             IO.File.Copy(Output & "/" & part, Common & "/" & part)
@@ -39,15 +41,34 @@ Public Class InstallTests
         Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\PelnoMex", False)
     End Sub
 
-    ''' <summary>Starts the installer and shows the Install page, as Options or Registeration do.</summary>
-    Private Shared Function Installing() As Gui
+    ''' <summary>
+    ''' Starts the installer on Options, ticks the components named (the finder with Germany) and
+    ''' goes on with Next as the user does; without the helper's stored credentials, Registeration
+    ''' then takes the ID given and its Next leads to Install.
+    ''' </summary>
+    Private Shared Function Installing(ByVal id As String, ByVal ParamArray boxes() As String) As Gui
         Dim ui As New Gui(Function() New MainForm())
-        ' As after Options or Registeration: the window has faded in before the page is shown.
         Assert.True(ui.WaitFor(Function() ui.Form.Opacity = 1))
+        Dim page As Options = Options.GetInstance()
         ui.Do(Sub()
                   ui.Form.Controls("Panel1").Controls.Clear()
-                  ui.Form.Controls("Panel1").Controls.Add(Install.GetInstance())
+                  ui.Form.Controls("Panel1").Controls.Add(page)
+                  For Each box As String In {"CheckBox1", "CheckBox2", "CheckBox3", "CheckBox4"}
+                      CType(page.Controls(box), CheckBox).Checked = boxes.Contains(box)
+                  Next
+                  Dim countries As ComboBox = CType(page.Controls("ComboBox1"), ComboBox)
+                  countries.SelectedIndex = countries.FindStringExact("Germany")
               End Sub)
+        ui.Click(page, "Button1")
+        If id IsNot Nothing Then
+            Dim registration As Registeration = Registeration.GetInstance()
+            Assert.True(ui.WaitFor(Function() registration.Parent IsNot Nothing AndAlso ui.Form.Opacity = 1))
+            ui.Do(Sub()
+                      registration.Controls("TextBox1").Text = id
+                      registration.Controls("TextBox2").Text = "secret"
+                  End Sub)
+            ui.Click(registration, "Button1")
+        End If
         Return ui
     End Function
 
@@ -57,14 +78,7 @@ Public Class InstallTests
 
     <Fact>
     Public Sub FinderAndHelperAreDownloadedExpandedAndSetUp()
-        MainForm.OfflineDirectory = "Install"
-        MainForm.Helper = "Install"
-        MainForm.CountryURL = "http://download.hotspot.example/finder/1/3/finderdb.zip"
-        MainForm.SelectedCountry = "Germany"
-        MainForm.HelperAcive = "1"
-        MainForm.PelnoMexID = "traveller"
-        MainForm.PelnoMexPassword = "secret"
-        Using ui As Gui = Installing()
+        Using ui As Gui = Installing("traveller", "CheckBox1", "CheckBox2")
             Assert.True(Finished(ui))
             Dim listed As String() = ui.Do(Function() Finish.GetInstance().Controls.OfType(Of Label)().Select(Function(l) l.Text).ToArray())
             Assert.Contains(Chr(187) & "   PelnoMex Hotspot Helper", listed)
@@ -76,19 +90,16 @@ Public Class InstallTests
         Assert.Equal({"HotspotFinderSetup.exe", "jwEncryptDB.exe offline.db", "jwEncryptDB.exe updatepref.db", "jwFinderSvc.exe", "HotspotHelperSetup.exe /UN=traveller /PW=secret"},
                      VendorLog.Runs(log, "HotspotHelperSetup"))
         Assert.True(Running("Notify1.exe", True), "the Notify popup did not show")
-        ' The installer's process scans throw on a process that ends while they read it, so the
-        ' popup ends before the next test.
-        Assert.True(Running("Notify1.exe", False), "the Notify popup did not end")
-        Threading.Thread.Sleep(1000)
     End Sub
 
     <Fact>
     Public Sub WithTheIEToolbarTheServiceIsInstalledAndStartedFirst()
-        MainForm.IEToolbar = "Install"
-        MainForm.Helper = "Install"
+        Dim helper As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\PelnoMex\PelnoMex Hotspot Helper")
+        helper.SetValue("UN", New Byte() {1, 2, 3}, RegistryValueKind.Binary)
+        helper.SetValue("PW", New Byte() {4, 5, 6}, RegistryValueKind.Binary)
         Dim controller As Object = Activator.CreateInstance(Type.GetType("System.ServiceProcess.ServiceController, PelnoMex.Stubs.ServiceProcess"), "PelnoMex")
         Try
-            Using ui As Gui = Installing()
+            Using ui As Gui = Installing(Nothing, "CheckBox2", "CheckBox3")
                 Assert.True(Finished(ui))
             End Using
             Using key As RegistryKey = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\PelnoMex")
@@ -108,7 +119,11 @@ Public Class InstallTests
     Public Sub ADownloadTheServerDoesNotHaveEndsTheProgram()
         MainForm.Helper = "Install"
         MainForm.HelperURL = "http://download.example/HelperInstaller/1.0/Missing.exe"
-        Using ui As Gui = Installing()
+        Using ui As New Gui(Function() New MainForm())
+            ui.Do(Sub()
+                      ui.Form.Controls("Panel1").Controls.Clear()
+                      ui.Form.Controls("Panel1").Controls.Add(Install.GetInstance())
+                  End Sub)
             Assert.True(ui.Ended(20000))
         End Using
         SyncLock VendorServer.Requests

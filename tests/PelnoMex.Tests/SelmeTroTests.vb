@@ -67,17 +67,15 @@ Public Class SelmeTroTests
             Assert.Equal({"1", "EU", "WW", "2", "3"}, ids)
         End Using
 
-        Gui.ResetShared(GetType(MainForm), GetType(Options))
+        Gui.ResetShared(GetType(MainForm), GetType(Welcome), GetType(Agreement), GetType(Options))
         For Each product As String In {"Hotspot Finder", "IE Toolbar", "Firefox Toolbar", "Windows Service"}
             Registry.LocalMachine.CreateSubKey(Products & "\" & product)
         Next
-        ' Options is shown as the window loads: under Mono, a message box in a page's Load while the
-        ' message loop runs makes the Load run twice, and the loop then misses its end.
-        Using ui As New Gui(Function()
-                                Dim window As New MainForm()
-                                AddHandler window.Load, Sub() ShowOptions(window)
-                                Return window
-                            End Function)
+        Using ui As New Gui(Function() New MainForm())
+            Assert.True(Reaches(ui, Welcome.GetInstance()))
+            ui.Click(Welcome.GetInstance(), "Button1")
+            Assert.True(Reaches(ui, Agreement.GetInstance()))
+            ui.Click(Agreement.GetInstance(), "Button1")
             Assert.True(ui.Ended(10000))
             Assert.True(ui.MessageShown("You already have all PelnoMex Hotspot Helper's components installed."))
         End Using
