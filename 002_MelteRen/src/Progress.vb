@@ -216,7 +216,7 @@ Public Class Progress
                 System.IO.File.Delete(Environment.GetFolderPath((Environment.SpecialFolder.StartMenu)).ToString & "\Programs\PelnoMex Hotspot Helper\Uninstall Helper Components.lnk")
                 System.IO.Directory.Delete(Environment.GetFolderPath((Environment.SpecialFolder.StartMenu)).ToString & "\Programs\PelnoMex Hotspot Helper", True)
                 System.IO.File.Delete(RootLocation & "\PelnoMexRemove.exe")
-                CallProcess(RootLocation & "JHSUinstall.exe", "No")
+                CallProcess(RootLocation & "\JHSUinstall.exe", "No")
             Catch ex As Exception
                 ex = Nothing
             End Try

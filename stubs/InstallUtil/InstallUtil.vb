@@ -2,7 +2,8 @@
 ' Manager, which Mono's ServiceInstaller does not do. "InstallUtil <assembly>" registers each
 ' ServiceInstaller's service under HKLM\System\CurrentControlSet\Services\<ServiceName>, then runs
 ' the assembly's RunInstaller classes (so their AfterInstall handlers run); "InstallUtil <assembly>
-' /u" runs their uninstall and removes the keys. The exit code is 0 on success, 1 on failure.
+' /u" runs their uninstall, stops each service that runs and removes the keys. The exit code is 0
+' on success, 1 on failure.
 Imports System.ComponentModel
 Imports System.Configuration.Install
 Imports System.ServiceProcess
@@ -23,6 +24,7 @@ Module InstallUtil
             If uninstall Then
                 installers.ForEach(Sub(i) Run(i, "Uninstall", New Hashtable()))
                 For Each service As ServiceInstaller In services
+                    StopService(service.ServiceName)
                     Registry.LocalMachine.DeleteSubKeyTree(ServicesKey & service.ServiceName, False)
                 Next
             Else
@@ -41,6 +43,31 @@ Module InstallUtil
         Catch ex As Exception
             Console.Error.WriteLine("An exception occurred: " & ex.ToString())
             Return 1
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Stops a running service before it is deleted, as the Service Control Manager does: the
+    ''' ServiceController stand-in's lock file, &lt;temp&gt;/&lt;name&gt;.lock, holds the id of its
+    ''' mono-service process, which calls OnStop on SIGTERM. Waits up to 30 s for the process to end.
+    ''' </summary>
+    Private Sub StopService(ByVal name As String)
+        Dim lock As String = IO.Path.Combine(IO.Path.GetTempPath(), name & ".lock")
+        Dim id As Integer
+        If Not IO.File.Exists(lock) OrElse Not Integer.TryParse(IO.File.ReadAllText(lock).Trim(), id) OrElse Not Running(id) Then Return
+        Process.Start("kill", "-TERM " & id).WaitForExit()
+        Dim watch As Stopwatch = Stopwatch.StartNew()
+        While Running(id) AndAlso watch.ElapsedMilliseconds < 30000
+            Threading.Thread.Sleep(100)
+        End While
+    End Sub
+
+    ''' <summary>True while the process runs (it is neither gone nor a zombie awaiting its parent).</summary>
+    Private Function Running(ByVal id As Integer) As Boolean
+        Try
+            Return Not IO.File.ReadAllText("/proc/" & id & "/stat").Contains(") Z ")
+        Catch ex As IO.IOException
+            Return False
         End Try
     End Function
 

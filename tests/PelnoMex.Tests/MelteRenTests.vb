@@ -5,6 +5,8 @@ Public Class MelteRenTests
     Implements IDisposable
 
     Private Const Root As String = "/PelnoMex"
+    ''' <summary>The suite's Start Menu folder (the Start Menu folder is "" under Mono).</summary>
+    Private Const StartMenuFolder As String = "/Programs/PelnoMex Hotspot Helper"
     Private Const SuiteKey As String = "Software\Microsoft\Windows\CurrentVersion\Uninstall\PelnoMexHotspotSuite"
 
     Public Sub New()
@@ -66,14 +68,19 @@ Public Class MelteRenTests
     Public Sub UninstallRemovesTheChosenComponentsWithProgress()
         Installed("Hotspot Finder", "Hotspot Helper", "PelnoMex Hotspot Helper", "Windows Service", "IE Toolbar")
         Registry.LocalMachine.CreateSubKey(SuiteKey).SetValue("DisplayName", "PelnoMex")
-        For Each remover As String In {"Hotspot Finder/Uninstall.exe", "Hotspot Helper/Uninstall.exe", "PelnoMexIE/IERemove.exe", "PelnoMexIE/PelnoMexIE.dll"}
+        IO.Directory.CreateDirectory(StartMenuFolder)
+        For Each remover As String In {"Hotspot Finder/Uninstall.exe", "Hotspot Helper/Uninstall.exe", "PelnoMexIE/IERemove.exe", "PelnoMexIE/PelnoMexIE.dll", "JHSUinstall.exe"}
             IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(Root & "/" & remover))
             IO.File.Copy(VendorLog.Program, Root & "/" & remover)
         Next
-        For Each part As String In {"SynoVik.exe", "PelnoMex.Stubs.Management.dll"}
+        For Each part As String In {"SynoVik.exe", "SynoVik.exe.config", "libpelnowinapi.so", "PelnoMex.Stubs.Management.dll", "wmi-repository.xml"}
             IO.File.Copy(IO.Path.Combine(IO.Path.GetDirectoryName(VendorLog.Program), part), Root & "/" & part)
         Next
         Assert.Equal(0, ServiceInstallTests.InstallUtil(Root & "/SynoVik.exe"))
+        Dim controller As Object = Activator.CreateInstance(Type.GetType("System.ServiceProcess.ServiceController, PelnoMex.Stubs.ServiceProcess"), "PelnoMex")
+        controller.Start()
+        controller.WaitForStatus(4)
+        Dim service As String = "/proc/" & IO.File.ReadAllText(IO.Path.Combine(IO.Path.GetTempPath(), "PelnoMex.lock")).Trim()
         Dim log As String = VendorLog.Start()
 
         Using ui As New Gui(Function() New Form1())
@@ -87,9 +94,13 @@ Public Class MelteRenTests
             Assert.True(ui.WaitFor(Function() Form1.CurrentTab = "Finish", 60000))
 
             Dim bar As Object = Progress.GetInstance().Controls("XtraProgressBar2")
-            Assert.Equal({100, 100}, {CInt(bar.BarValue), CInt(bar.BarMax)})
+            ' Four components weigh 25 each; the suite's remover adds its 25 beyond the end.
+            Assert.Equal({125, 100}, {CInt(bar.BarValue), CInt(bar.BarMax)})
         End Using
-        Assert.Equal({"IERemove.exe", "Uninstall.exe", "Uninstall.exe"}, IO.File.ReadAllLines(log).OrderBy(Function(l) l).ToArray())
+        Assert.False(IO.Directory.Exists(service), "the service's process still runs")
+        ' With the suite's last product gone, its remover runs (without being waited for).
+        Assert.Equal({"IERemove.exe", "JHSUinstall.exe", "Uninstall.exe", "Uninstall.exe"}, VendorLog.Runs(log, "JHSUinstall").OrderBy(Function(l) l).ToArray())
+        Assert.False(IO.Directory.Exists(StartMenuFolder))
         For Each key As String In {"SOFTWARE\PelnoMex\Hotspot Finder", "SOFTWARE\PelnoMex\Hotspot Helper", "SOFTWARE\PelnoMex\Windows Service",
                                    "SOFTWARE\PelnoMex\IE Toolbar", "System\CurrentControlSet\Services\PelnoMex", SuiteKey}
             Assert.Null(Registry.LocalMachine.OpenSubKey(key))
