@@ -34,6 +34,9 @@ Namespace System.ServiceProcess
         Public Sub Start()
             Dim image As String = ImagePath()
             If ProcessId() > 0 Then Throw New InvalidOperationException("An instance of the service " & name & " is already running.")
+            ' mono-service leaves its lock file behind when it ends before it handles signals, and
+            ' refuses to start while the file exists: a file whose process has ended goes.
+            IO.File.Delete(LockFile)
             ' Not as a daemon: the service stays a child of this process, which reaps it when it ends.
             Dim host As New ProcessStartInfo("mono-service", String.Format("--no-daemon -l:""{0}"" -d:""{1}"" ""{2}""", LockFile, IO.Path.GetDirectoryName(image), image))
             host.UseShellExecute = False
