@@ -69,6 +69,14 @@ Public Class Gui
         [Do](Sub() CType(page.Controls(name), Button).PerformClick())
     End Sub
 
+    ''' <summary>Shows a page in the window's Panel1 in place of the one it shows.</summary>
+    Public Sub Show(ByVal page As Control)
+        [Do](Sub()
+                 Form.Controls("Panel1").Controls.Clear()
+                 Form.Controls("Panel1").Controls.Add(page)
+             End Sub)
+    End Sub
+
     ''' <summary>Calls a control's protected On... method on the window's thread, as a user's action would.</summary>
     Public Sub Raise(ByVal target As Object, ByVal method As String, ByVal e As EventArgs)
         [Do](Sub() target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(target, {e}))

@@ -50,9 +50,8 @@ Public Class InstallTests
         Dim ui As New Gui(Function() New MainForm())
         Assert.True(ui.WaitFor(Function() ui.Form.Opacity = 1))
         Dim page As Options = Options.GetInstance()
+        ui.Show(page)
         ui.Do(Sub()
-                  ui.Form.Controls("Panel1").Controls.Clear()
-                  ui.Form.Controls("Panel1").Controls.Add(page)
                   For Each box As String In {"CheckBox1", "CheckBox2", "CheckBox3", "CheckBox4"}
                       CType(page.Controls(box), CheckBox).Checked = boxes.Contains(box)
                   Next
@@ -97,7 +96,7 @@ Public Class InstallTests
         Dim helper As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\PelnoMex\PelnoMex Hotspot Helper")
         helper.SetValue("UN", New Byte() {1, 2, 3}, RegistryValueKind.Binary)
         helper.SetValue("PW", New Byte() {4, 5, 6}, RegistryValueKind.Binary)
-        Dim controller As Object = Activator.CreateInstance(Type.GetType("System.ServiceProcess.ServiceController, PelnoMex.Stubs.ServiceProcess"), "PelnoMex")
+        Dim controller As Object = ServiceInstallTests.Controller()
         Try
             Using ui As Gui = Installing(Nothing, "CheckBox2", "CheckBox3")
                 Assert.True(Finished(ui))
@@ -120,10 +119,7 @@ Public Class InstallTests
         MainForm.Helper = "Install"
         MainForm.HelperURL = "http://download.example/HelperInstaller/1.0/Missing.exe"
         Using ui As New Gui(Function() New MainForm())
-            ui.Do(Sub()
-                      ui.Form.Controls("Panel1").Controls.Clear()
-                      ui.Form.Controls("Panel1").Controls.Add(Install.GetInstance())
-                  End Sub)
+            ui.Show(Install.GetInstance())
             Assert.True(ui.Ended(20000))
         End Using
         SyncLock VendorServer.Requests

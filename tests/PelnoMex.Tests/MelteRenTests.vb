@@ -77,7 +77,7 @@ Public Class MelteRenTests
             IO.File.Copy(IO.Path.Combine(IO.Path.GetDirectoryName(VendorLog.Program), part), Root & "/" & part)
         Next
         Assert.Equal(0, ServiceInstallTests.InstallUtil(Root & "/SynoVik.exe"))
-        Dim controller As Object = Activator.CreateInstance(Type.GetType("System.ServiceProcess.ServiceController, PelnoMex.Stubs.ServiceProcess"), "PelnoMex")
+        Dim controller As Object = ServiceInstallTests.Controller()
         controller.Start()
         controller.WaitForStatus(4)
         Dim service As String = "/proc/" & IO.File.ReadAllText(IO.Path.Combine(IO.Path.GetTempPath(), "PelnoMex.lock")).Trim()
@@ -116,11 +116,8 @@ Public Class MelteRenTests
         Registry.LocalMachine.CreateSubKey("SOFTWARE\PelnoMex").SetValue("Version", "2.2.0.0")
         Using ui As New Gui(Function() New Form1())
             Dim page As Finish = Finish.GetInstance()
-            ui.Do(Sub()
-                      ui.Form.Controls("Panel1").Controls.Clear()
-                      ui.Form.Controls("Panel1").Controls.Add(page)
-                      page.Controls("TextBox1").Text = "Too slow & loud"
-                  End Sub)
+            ui.Show(page)
+            ui.Do(Sub() page.Controls("TextBox1").Text = "Too slow & loud")
             For Each address In {New With {.Text = "", .Message = "Please enter your email address"}, New With {.Text = "me@nowhere", .Message = "Please enter a valid email address"}}
                 Dim text As String = address.Text
                 ui.Do(Sub() page.Controls("TextBox2").Text = text)

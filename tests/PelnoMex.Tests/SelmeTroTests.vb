@@ -30,15 +30,6 @@ Public Class SelmeTroTests
         Return ui.WaitFor(Function() Shown(ui) Is page AndAlso ui.Form.Opacity = 1)
     End Function
 
-    Private Shared Sub ShowOptions(ByVal ui As Gui)
-        ui.Do(Sub() ShowOptions(ui.Form))
-    End Sub
-
-    Private Shared Sub ShowOptions(ByVal window As Form)
-        window.Controls("Panel1").Controls.Clear()
-        window.Controls("Panel1").Controls.Add(Options.GetInstance())
-    End Sub
-
     <Fact>
     Public Sub TheShapedWindowFadesInOnWelcomeAndNextAndBackWalkThePages()
         Using ui As New Gui(Function() New MainForm())
@@ -60,7 +51,7 @@ Public Class SelmeTroTests
         Registry.LocalMachine.CreateSubKey(Products & "\Hotspot Helper")
         Registry.LocalMachine.CreateSubKey(FirefoxPath)
         Using ui As New Gui(Function() New MainForm())
-            ShowOptions(ui)
+            ui.Show(Options.GetInstance())
             Dim page As Options = Options.GetInstance()
             Assert.Equal({True, False, True, True}, ui.Do(Function() {"CheckBox1", "CheckBox2", "CheckBox3", "CheckBox4"}.Select(Function(n) page.Controls(n).Visible).ToArray()))
             Dim ids As String() = ui.Do(Function() CType(page.Controls("ComboBox1"), ComboBox).Items.Cast(Of DataRowView)().Select(Function(r) CStr(r("id"))).ToArray())
@@ -91,7 +82,7 @@ Public Class SelmeTroTests
                 helper.SetValue("PW", New Byte() {4, 5, 6}, RegistryValueKind.Binary)
             End If
             Using ui As New Gui(Function() New MainForm())
-                ShowOptions(ui)
+                ui.Show(Options.GetInstance())
                 Dim page As Options = Options.GetInstance()
                 ui.Do(Sub()
                           For Each box As String In {"CheckBox1", "CheckBox2", "CheckBox3"}

@@ -6,6 +6,11 @@ Public Class ServiceInstallTests
     ''' <summary>The Windows folder stand-in, which holds the InstallUtil stand-in.</summary>
     Public Shared ReadOnly WindowsFolder As String = IO.Path.GetFullPath(IO.Path.Combine(Output, "../../../../stubs/InstallUtil/bin/Windows"))
 
+    ''' <summary>The ServiceController stand-in for the PelnoMex service, as the programs use it.</summary>
+    Public Shared Function Controller() As Object
+        Return Activator.CreateInstance(Type.GetType("System.ServiceProcess.ServiceController, PelnoMex.Stubs.ServiceProcess"), "PelnoMex")
+    End Function
+
     Public Shared Function InstallUtil(ByVal ParamArray args() As String) As Integer
         Dim run As Process = Process.Start("mono", """" & WindowsFolder & "/Microsoft.NET/Framework/v2.0.50727/InstallUtil.exe"" " & String.Join(" ", args.Select(Function(a) """" & a & """")))
         run.WaitForExit()
@@ -31,7 +36,7 @@ Public Class ServiceInstallTests
     Public Sub TheControllerStartsAndStopsTheInstalledService()
         Service.Prepare()
         Environment.SetEnvironmentVariable("PELNOMEX_WMI_REPOSITORY", Nothing)
-        Dim controller As Object = Activator.CreateInstance(Type.GetType("System.ServiceProcess.ServiceController, PelnoMex.Stubs.ServiceProcess"), "PelnoMex")
+        Dim controller As Object = ServiceInstallTests.Controller()
         Assert.Throws(Of InvalidOperationException)(Function() controller.Status)
         Assert.Equal(0, InstallUtil(IO.Path.Combine(Output, "SynoVik.exe")))
         Try
