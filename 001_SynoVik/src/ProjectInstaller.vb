@@ -52,7 +52,7 @@ Imports System.Configuration.Install
         '
         Me.ServiceInstaller1.DisplayName = "PelnoMex Wi-Fi info collection"
         Me.ServiceInstaller1.ServiceName = "PelnoMex"
-        Me.ServiceInstaller1.ServicesDependedOn = New String() {"Netman", "Eventlog", "Tcpip", "winmgmt", "WMI Performance Adapter"}
+        Me.ServiceInstaller1.ServicesDependedOn = New String() {"Netman", "Eventlog", "Tcpip", "winmgmt", "WmiApSrv"}
         Me.ServiceInstaller1.StartType = System.ServiceProcess.ServiceStartMode.Automatic
         '
         'ProjectInstaller

@@ -162,7 +162,7 @@ Public Class Service1
 
     ''' <summary>
     ''' System.Timers.Timer raises Elapsed on thread-pool threads, so this handler and Timer2's can
-    ''' overlap and share the WMI fields.
+    ''' overlap; Timer2's GetDataRcvd keeps its WMI query objects to itself.
     ''' </summary>
     Private Sub Timer1_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles Timer1.Elapsed
         Try
@@ -236,6 +236,8 @@ Public Class Service1
             Exit Sub
         End If
         Dim theFixedCard As String = TheCard.Replace("#", "_")
+        ' Its own query objects: Timer1's refresh uses the fields of these names on another thread.
+        Dim Oq As ObjectQuery, query As ManagementObjectSearcher, Qc As ManagementObjectCollection, Mo As ManagementObject
         Try
             ' Timer2 runs this every second while a browser is open. The results go into shared
             ' fields that the next GetWiFiInfo writes out as slots 4, 8, 9 and 13.
@@ -397,7 +399,7 @@ Public Class Service1
             End Try
             Dim dpRunning As String
             Try
-                If IsCheckProcess("SpotLockDP.exe") Then
+                If IsCheckProcess("SpotLockDP") Then
                     dpRunning = "Yes"
                 Else
                     dpRunning = "No"
@@ -712,12 +714,14 @@ Public Class Service1
                         ' throws and the value stays empty.
                         Dim SubWFCheck As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\PelnoMex", False)
                         WFcheck = CStr(SubWFCheck.GetValue("username"))
+                        SubWFCheck.Close()
                     Catch ex As Exception
                     End Try
                     Dim clientMode As String = ""
                     Try
                         Dim SubWFCheck As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\PelnoMex\PelnoMex Hotspot Helper", False)
                         clientMode = CStr(SubWFCheck.GetValue("Mode"))
+                        SubWFCheck.Close()
                     Catch ex As Exception
                     End Try
                     Dim JavascriptFile As String
@@ -729,9 +733,9 @@ Public Class Service1
                     ' gateway, 21 helper status, 22 connection state, 23 finder page, 24 user
                     ' name, 25 mode. Lines end with CR only.
                     JavascriptFile = "var WiFiInfoArray = new Array();" + ControlChars.Cr
-                    ' Apostrophes are removed so the value cannot close the JavaScript string
-                    ' literal early.
-                    JavascriptFile = JavascriptFile + "WiFiInfoArray[0] = '" + ssid.Replace("'", "") + "'" + ";" + ControlChars.Cr
+                    ' Apostrophes are removed and backslashes doubled so the value cannot close the
+                    ' JavaScript string literal early.
+                    JavascriptFile = JavascriptFile + "WiFiInfoArray[0] = '" + ssid.Replace("'", "").Replace("\", "\\") + "'" + ";" + ControlChars.Cr
                     JavascriptFile = JavascriptFile + "WiFiInfoArray[1] = '" + CStr(signal_quality) + "'" + ";" + ControlChars.Cr
                     JavascriptFile = JavascriptFile + "WiFiInfoArray[2] = '" + TheCard.Replace("'", "") + "'" + ";" + ControlChars.Cr
                     JavascriptFile = JavascriptFile + "WiFiInfoArray[3] = '" + EncType + "'" + ";" + ControlChars.Cr
@@ -748,7 +752,7 @@ Public Class Service1
                     JavascriptFile = JavascriptFile + "WiFiInfoArray[14] = '" + SpotLock + "'" + ";" + ControlChars.Cr
                     JavascriptFile = JavascriptFile + "WiFiInfoArray[15] = '" + dpRunning + "'" + ";" + ControlChars.Cr
                     JavascriptFile = JavascriptFile + "WiFiInfoArray[16] = '" + EncryptionMode + "'" + ";" + ControlChars.Cr
-                    JavascriptFile = JavascriptFile + "WiFiInfoArray[17] = '" + DNSDomain + "'" + ";" + ControlChars.Cr
+                    JavascriptFile = JavascriptFile + "WiFiInfoArray[17] = '" + DNSDomain.Replace("\", "\\").Replace("'", "\'") + "'" + ";" + ControlChars.Cr
                     JavascriptFile = JavascriptFile + "WiFiInfoArray[18] = '" + LeaseObtained + "'" + ";" + ControlChars.Cr
                     JavascriptFile = JavascriptFile + "WiFiInfoArray[19] = '" + DNS + "'" + ";" + ControlChars.Cr
                     JavascriptFile = JavascriptFile + "WiFiInfoArray[20] = '" + GatewayIPAddress + "'" + ";" + ControlChars.Cr

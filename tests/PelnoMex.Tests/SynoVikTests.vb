@@ -34,15 +34,41 @@ Public Class SynoVikTests
         Registry.LocalMachine.CreateSubKey("SOFTWARE\PelnoMex").SetValue("username", "traveller")
         Registry.LocalMachine.CreateSubKey("SOFTWARE\PelnoMex\PelnoMex Hotspot Helper").SetValue("Mode", "Auto")
         Try
-            service.GetWiFiInfo()
+            Using Service.Browser("SpotLockDP")
+                service.GetWiFiInfo()
+            End Using
         Finally
             Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\PelnoMex")
         End Try
 
         Assert.Equal(New String() {"PelnoCafe", "80", "Intel(R) PRO/Wireless 3945ABG Net...", "WPA2", "0", "192.0.2.23",
                                    "00:13:CE:12:34:56", "Off", "0", "0", "Infrastructure", "6", "00:1A:2B:0C:4D:5E", "0",
-                                   "Installed", "No", "Full", "cafe.example", CStr(New Date(2006, 10, 25, 9, 30, 0)),
+                                   "Installed", "Yes", "Full", "cafe.example", CStr(New Date(2006, 10, 25, 9, 30, 0)),
                                    "192.0.2.53", "192.0.2.1", "Connected", "", "", "traveller", "Auto"}, Service.Slots())
+    End Sub
+
+    <Fact>
+    Public Sub TrafficReadingsWhileARefreshRunsLeaveItsQueriesAlone()
+        Using Service.Browser("firefox")
+            service.GetWiFiInfo()
+            Dim expected As String() = Service.Slots()
+            Dim reading As Boolean = True
+            Dim timer2 As New Threading.Thread(Sub()
+                                                   While reading
+                                                       service.GetDataRcvd()
+                                                   End While
+                                               End Sub)
+            timer2.Start()
+            Try
+                For i As Integer = 1 To 20
+                    service.GetWiFiInfo()
+                    Assert.Equal(expected, Service.Slots())
+                Next
+            Finally
+                reading = False
+                timer2.Join()
+            End Try
+        End Using
     End Sub
 
     <Fact>
