@@ -130,6 +130,8 @@ Public Class Finish
         Dim receiveStream As Stream = myHttpWebResponse.GetResponseStream()
         Dim readStream As New StreamReader(receiveStream)
         responseData = readStream.ReadToEnd()
+        readStream.Close()
+        myHttpWebResponse.Close()
 
         Return "1"
     End Function

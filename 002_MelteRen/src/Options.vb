@@ -68,9 +68,10 @@ Public Class Options
             ' HelperV key throws into the empty Catch.
             If Not Helper Is Nothing Then
                 Dim HelperS As String
-                HelperS = CType(HelperV.GetValue("Version", ""), String)
-                Form1.HelperVersion = HelperS
                 Helper.Close()
+                HelperS = CType(HelperV.GetValue("Version", ""), String)
+                HelperV.Close()
+                Form1.HelperVersion = HelperS
                 If HelperS.Length > 0 Then
                     Helper_t.FlatStyle = Windows.Forms.FlatStyle.Flat
                     Helper_t.Text = "PelnoMex Hotspot Helper " + HelperS

@@ -16,6 +16,7 @@ Public Class MelteRenTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Control.CheckForIllegalCrossThreadCalls = False
         Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\PelnoMex", False)
         Registry.LocalMachine.DeleteSubKeyTree(SuiteKey, False)
     End Sub
@@ -82,6 +83,8 @@ Public Class MelteRenTests
         controller.WaitForStatus(4)
         Dim service As String = "/proc/" & IO.File.ReadAllText(IO.Path.Combine(IO.Path.GetTempPath(), "PelnoMex.lock")).Trim()
         Dim log As String = VendorLog.Start()
+        ' As .NET checks with a debugger attached: the page's controls are its window's thread's alone.
+        Control.CheckForIllegalCrossThreadCalls = True
 
         Using ui As New Gui(Function() New Form1())
             Dim page As Options = Options.GetInstance()
@@ -94,8 +97,8 @@ Public Class MelteRenTests
             Assert.True(ui.WaitFor(Function() Form1.CurrentTab = "Finish", 60000))
 
             Dim bar As Object = Progress.GetInstance().Controls("XtraProgressBar2")
-            ' Four components weigh 25 each; the suite's remover adds its 25 beyond the end.
-            Assert.Equal({125, 100}, {CInt(bar.BarValue), CInt(bar.BarMax)})
+            ' Four components weigh 25 each, and the suite's remover 25 more.
+            Assert.Equal({125, 125}, {CInt(bar.BarValue), CInt(bar.BarMax)})
         End Using
         Assert.False(IO.Directory.Exists(service), "the service's process still runs")
         ' With the suite's last product gone, its remover runs (without being waited for).
