@@ -80,12 +80,12 @@ Public Class Progress
             myPro.StartInfo.FileName = path
             myPro.StartInfo.CreateNoWindow = True
             myPro.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-            Invoke(Sub() XtraProgressBar2.BarValue = XtraProgressBar2.BarValue + 10)
+            BeginInvoke(Sub() XtraProgressBar2.BarValue = XtraProgressBar2.BarValue + 10)
             myPro.Start()
             If wait = "Yes" Then
                 myPro.WaitForExit()
             End If
-            Invoke(Sub() XtraProgressBar2.BarValue = XtraProgressBar2.BarValue + 15)
+            BeginInvoke(Sub() XtraProgressBar2.BarValue = XtraProgressBar2.BarValue + 15)
             myPro.Close()
         Catch ex As Exception
             ex = Nothing
@@ -97,8 +97,8 @@ Public Class Progress
         ' Each product is weighted 25 on the bar: CallProcess adds 10 and then 15, and
         ' UnInstallService adds 5+5+5+10 when it succeeds. For example, 3 selected items give a
         ' maximum of 75; the suite's remover at the end adds its 25 to the maximum. This runs on a
-        ' thread of its own, so what it shows goes through the page's thread (Invoke).
-        Invoke(Sub() XtraProgressBar2.BarMax = (Form1.NumberOfItems * 25))
+        ' thread of its own, so what it shows is queued to the page's thread (BeginInvoke).
+        BeginInvoke(Sub() XtraProgressBar2.BarMax = (Form1.NumberOfItems * 25))
 
         'The Firefox Reg key
         Dim FF As RegistryKey
@@ -111,7 +111,7 @@ Public Class Progress
                 End If
 
 
-                Invoke(Sub() Label1.Text = "Uninstalling PelnoMex Wi-Fi Hotspot Finder")
+                BeginInvoke(Sub() Label1.Text = "Uninstalling PelnoMex Wi-Fi Hotspot Finder")
                 CallProcess(OfflineLocation & "\Uninstall.exe", "Yes")
                 'Die reg keys die!!!
                 Registry.LocalMachine.DeleteSubKey("SOFTWARE\PelnoMex\Hotspot Finder", False)
@@ -124,7 +124,7 @@ Public Class Progress
 
         If Form1.Uninstall_FF = True Then
             Try
-                Invoke(Sub() Label1.Text = "Uninstalling PelnoMex Toolbar for Firefox")
+                BeginInvoke(Sub() Label1.Text = "Uninstalling PelnoMex Toolbar for Firefox")
                 CallProcess(FFLocation & "\Uninstall.exe", "Yes")
             Catch ex As Exception
                 ex = Nothing
@@ -141,7 +141,7 @@ Public Class Progress
             If System.IO.File.Exists(SystemLocation & "\PelnoMexIE.dll") Then
 
                 Try
-                    Invoke(Sub() Label1.Text = "Uninstalling Internet Explorer Wi-Fi Toolbar")
+                    BeginInvoke(Sub() Label1.Text = "Uninstalling Internet Explorer Wi-Fi Toolbar")
                     CallProcess(SystemLocation & "\IERemove.exe", "Yes")
                     System.IO.Directory.Delete(SystemLocation, True)
                 Catch ex As Exception
@@ -159,7 +159,7 @@ Public Class Progress
 
         If Form1.Uninstall_Service = True Then
             Try
-                Invoke(Sub() Label1.Text = "Uninstalling PelnoMex Windows Service...")
+                BeginInvoke(Sub() Label1.Text = "Uninstalling PelnoMex Windows Service...")
                 Call UnInstallService()
                 Registry.LocalMachine.DeleteSubKey("SOFTWARE\PelnoMex\Windows Service", False)
                 ' The first two deletes are guarded one by one, so a failure there still lets the
@@ -191,7 +191,7 @@ Public Class Progress
                     KillRunningProcess("pelnomex-pluto")
                 End If
 
-                Invoke(Sub() Label1.Text = "Uninstalling PelnoMex Hotspot Helper Security")
+                BeginInvoke(Sub() Label1.Text = "Uninstalling PelnoMex Hotspot Helper Security")
                 CallProcess(HelperLocation & "\Uninstall.exe", "Yes")
                 Registry.LocalMachine.DeleteSubKey("SOFTWARE\PelnoMex\Hotspot Helper", False)
             End If
@@ -217,7 +217,7 @@ Public Class Progress
                 System.IO.File.Delete(Environment.GetFolderPath((Environment.SpecialFolder.StartMenu)).ToString & "\Programs\PelnoMex Hotspot Helper\Uninstall Helper Components.lnk")
                 System.IO.Directory.Delete(Environment.GetFolderPath((Environment.SpecialFolder.StartMenu)).ToString & "\Programs\PelnoMex Hotspot Helper", True)
                 System.IO.File.Delete(RootLocation & "\PelnoMexRemove.exe")
-                Invoke(Sub() XtraProgressBar2.BarMax += 25)
+                BeginInvoke(Sub() XtraProgressBar2.BarMax += 25)
                 CallProcess(RootLocation & "\JHSUinstall.exe", "No")
             Catch ex As Exception
                 ex = Nothing
@@ -249,20 +249,20 @@ Public Class Progress
     Public Sub UnInstallService()
 
         myController = New ServiceProcess.ServiceController("PelnoMex")
-        Invoke(Sub() XtraProgressBar2.BarValue = XtraProgressBar2.BarValue + 5)
+        BeginInvoke(Sub() XtraProgressBar2.BarValue = XtraProgressBar2.BarValue + 5)
         ' The path is quoted so that spaces in Program Files reach InstallUtil as one argument. /u
         ' makes InstallUtil uninstall rather than install.
         psInfo.Arguments = """" & RootLocation & "\SynoVik.exe"" /u"
         Try
-            Invoke(Sub() XtraProgressBar2.BarValue = XtraProgressBar2.BarValue + 5)
+            BeginInvoke(Sub() XtraProgressBar2.BarValue = XtraProgressBar2.BarValue + 5)
             psInfo.WindowStyle = ProcessWindowStyle.Hidden
             Dim uninstallProcess As Process = Process.Start(psInfo)
-            Invoke(Sub() XtraProgressBar2.BarValue = XtraProgressBar2.BarValue + 5)
+            BeginInvoke(Sub() XtraProgressBar2.BarValue = XtraProgressBar2.BarValue + 5)
 
             uninstallProcess.WaitForExit()
             myController.Refresh()
 
-            Invoke(Sub() XtraProgressBar2.BarValue = XtraProgressBar2.BarValue + 10)
+            BeginInvoke(Sub() XtraProgressBar2.BarValue = XtraProgressBar2.BarValue + 10)
 
         Catch ex As Exception
             ' On failure the uninstall is tried once more, and then the message is shown. An
