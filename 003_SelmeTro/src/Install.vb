@@ -96,17 +96,18 @@ Public Class Install
 
     End Sub
 
-    Private Sub CallProcess(ByVal path As String, ByVal wait As String)
+    Private Sub CallProcess(ByVal path As String, ByVal wait As String, Optional ByVal arguments As String = "")
         Try
             Dim p As New Process
             p.StartInfo.FileName = path
+            p.StartInfo.Arguments = arguments
             p.StartInfo.WindowStyle = ProcessWindowStyle.Minimized
-            XtraProgressBar1.BarValue += XtraProgressBar1.BarValue * 0.02
+            BeginInvoke(Sub() XtraProgressBar1.BarValue += XtraProgressBar1.BarValue * 0.02)
             p.Start()
             If wait = "Yes" Then
                 p.WaitForExit()
             End If
-            XtraProgressBar1.BarValue += XtraProgressBar1.BarValue * 0.02
+            BeginInvoke(Sub() XtraProgressBar1.BarValue += XtraProgressBar1.BarValue * 0.02)
             p.Close()
         Catch exExcute As Exception
 
@@ -214,6 +215,7 @@ Public Class Install
                 theForms.MainForm.DoMessage("Sorry, unable to download PelnoMex Hotspot Helper from hotspot-vendor.example.  Please try again later.")
                 Application.ExitThread()
                 Application.Exit()
+                Exit Sub
             End If
         End If
 
@@ -232,6 +234,7 @@ Public Class Install
                 theForms.MainForm.DoMessage("Sorry, unable to download PelnoMex Wi-Fi Hotspot Finder from hotspot-vendor.example.  Please try again later.")
                 Application.ExitThread()
                 Application.Exit()
+                Exit Sub
             End If
 
             'add the download size of the users selected offline database
@@ -268,10 +271,12 @@ Public Class Install
     End Sub
 
 #Region "PelnoMex Services"
+    ' This runs on the thread started in Load, and the downloads' events on threads of their own, so
+    ' what they show is queued to the page's thread (BeginInvoke).
     Public Sub DoPelnoMexServices()
         If theForms.MainForm.FFToolbar <> "Install" And theForms.MainForm.IEToolbar <> "Install" Then
-            XtraProgressBar1.BarMax = DownloadSize
-            XtraProgressBar1.BarValue = 0
+            BeginInvoke(Sub() XtraProgressBar1.BarMax = DownloadSize)
+            BeginInvoke(Sub() XtraProgressBar1.BarValue = 0)
 
             'start the offline db and wifi hotspot finder download
             If theForms.MainForm.OfflineDirectory = "Skipped" Then
@@ -295,14 +300,14 @@ Public Class Install
 
             'add a check for the existence of SynoVikTemp.exe in the programfiles directory
             If Not File.Exists(InstallerLocation & "\SynoVikTemp.exe") Then
-                Label1.Text = "Could not find the PelnoMex Wi-Fi service.  Setup file maybe corrput."
+                BeginInvoke(Sub() Label1.Text = "Could not find the PelnoMex Wi-Fi service.  Setup file maybe corrput.")
             End If
 
             'Pelnomex Service
-            Label1.Text = "Checking for prior installation of the PelnoMex Wi-Fi Service..."
-            Label2.Text = "Seaching for PelnoMex Wi-Fi Service..."
-            XtraProgressBar2.BarValue = 20
-            XtraProgressBar1.BarValue = 1
+            BeginInvoke(Sub() Label1.Text = "Checking for prior installation of the PelnoMex Wi-Fi Service...")
+            BeginInvoke(Sub() Label2.Text = "Seaching for PelnoMex Wi-Fi Service...")
+            BeginInvoke(Sub() XtraProgressBar2.BarValue = 20)
+            BeginInvoke(Sub() XtraProgressBar1.BarValue = 1)
             myController = New System.ServiceProcess.ServiceController("PelnoMex")
 
             'start the installation of the service.
@@ -329,25 +334,25 @@ Public Class Install
 
             'is PelnoMex Wi-Fi service installed
             If PelnoMexServicesIsInstalled = "Not Installed" Or PelnoMexServicesIsInstalled = "" Then
-                Label1.Text = "Installing the PelnoMex Wi-Fi Service..."
-                Label2.Text = ".Net Framework version: " & TheAction
-                XtraProgressBar2.BarValue = 30
-                XtraProgressBar1.BarValue = 2
+                BeginInvoke(Sub() Label1.Text = "Installing the PelnoMex Wi-Fi Service...")
+                BeginInvoke(Sub() Label2.Text = ".Net Framework version: " & TheAction)
+                BeginInvoke(Sub() XtraProgressBar2.BarValue = 30)
+                BeginInvoke(Sub() XtraProgressBar1.BarValue = 2)
 
                 'Intially install the services 
                 InstallService()
             Else
                 ' Unintstall and install.
-                Label1.Text = "Removing prior installation of PelnoMex Wi-Fi Service..."
-                Label2.Text = "Searching for installed version of the .Net framework..."
-                XtraProgressBar2.BarValue = 30
-                XtraProgressBar1.BarValue = 3
+                BeginInvoke(Sub() Label1.Text = "Removing prior installation of PelnoMex Wi-Fi Service...")
+                BeginInvoke(Sub() Label2.Text = "Searching for installed version of the .Net framework...")
+                BeginInvoke(Sub() XtraProgressBar2.BarValue = 30)
+                BeginInvoke(Sub() XtraProgressBar1.BarValue = 3)
                 UnInstallService()
 
-                Label1.Text = "Installing the PelnoMex Wi-Fi Service..."
-                Label2.Text = "Using .Net Framework version: " & TheAction
-                XtraProgressBar2.BarValue = 30
-                XtraProgressBar1.BarValue = 4
+                BeginInvoke(Sub() Label1.Text = "Installing the PelnoMex Wi-Fi Service...")
+                BeginInvoke(Sub() Label2.Text = "Using .Net Framework version: " & TheAction)
+                BeginInvoke(Sub() XtraProgressBar2.BarValue = 30)
+                BeginInvoke(Sub() XtraProgressBar1.BarValue = 4)
 
                 'install service
                 psInfo.Arguments = """" & RootLocation & "\SynoVik.exe" & """"
@@ -379,11 +384,11 @@ Public Class Install
 
 #Region "OfflineDirectory"
     Sub DoDownloadFinder()
-        Label4.Visible = True
+        BeginInvoke(Sub() Label4.Visible = True)
         'kill process and remove old directory and files for Finder
         If System.IO.Directory.Exists(OfflineLocation) Then
             KillRunningProcess("jwFinderSvc")
-            Label2.Text = "Removing prior installation of PelnoMex Wi-Fi Hotspot Finder..."
+            BeginInvoke(Sub() Label2.Text = "Removing prior installation of PelnoMex Wi-Fi Hotspot Finder...")
             Try
                 CallProcess(OfflineLocation & "\Uninstall.exe", "Yes")
             Catch ex As Exception
@@ -403,10 +408,10 @@ Public Class Install
     Private Sub FinderDownload_DownloadStarted() Handles FinderDownload.DownloadStarted
         d3 = Now.ToLocalTime
 
-        XtraProgressBar1.BarMax = DownloadSize
-        XtraProgressBar2.BarMin = 0
-        XtraProgressBar2.BarMax = FinderDownload.FileLength
-        XtraProgressBar2.BarValue = FinderDownload.FilePosition
+        BeginInvoke(Sub() XtraProgressBar1.BarMax = DownloadSize)
+        BeginInvoke(Sub() XtraProgressBar2.BarMin = 0)
+        BeginInvoke(Sub() XtraProgressBar2.BarMax = FinderDownload.FileLength)
+        BeginInvoke(Sub() XtraProgressBar2.BarValue = FinderDownload.FilePosition)
     End Sub
 
     Private Sub FinderDownload_DownloadProgress(ByVal iByteCount As Integer, ByVal iPosition As Integer, ByVal iLength As Integer) Handles FinderDownload.DownloadProgress
@@ -414,8 +419,8 @@ Public Class Install
             'track progress
 
             trcker += iByteCount
-            Label3.Text = EstimateTime(trcker)
-            Label4.Text = TransferRate(FinderDownload.FilePosition)
+            BeginInvoke(Sub() Label3.Text = EstimateTime(trcker))
+            BeginInvoke(Sub() Label4.Text = TransferRate(FinderDownload.FilePosition))
 
             dlprogress1 = CInt(FinderDownload.FilePosition / 1024)
             dlprogress2 = CInt(FinderDownload.FileLength / 1024)
@@ -431,10 +436,10 @@ Public Class Install
                 dlstring2 = Math.Round(dlprogress2, 2).ToString & "KB"
             End If
 
-            Label2.Text = "Download Progress: " & dlstring1 & " of " & dlstring2
-            Label1.Text = "Downloading PelnoMex Wi-Fi Hotspot Finder..."
-            XtraProgressBar1.BarValue = XtraProgressBar1.BarValue + FinderDownload.FilePosition / 100 / 3  ' arbitraty it must be overiden later
-            XtraProgressBar2.BarValue = FinderDownload.FilePosition
+            BeginInvoke(Sub() Label2.Text = "Download Progress: " & dlstring1 & " of " & dlstring2)
+            BeginInvoke(Sub() Label1.Text = "Downloading PelnoMex Wi-Fi Hotspot Finder...")
+            BeginInvoke(Sub() XtraProgressBar1.BarValue = XtraProgressBar1.BarValue + FinderDownload.FilePosition / 100 / 3)  ' arbitraty it must be overiden later
+            BeginInvoke(Sub() XtraProgressBar2.BarValue = FinderDownload.FilePosition)
 
         Catch ex As Exception
 
@@ -442,15 +447,17 @@ Public Class Install
     End Sub
 
     Private Sub FinderDownload_DownloadComplete() Handles FinderDownload.DownloadComplete
-        Label1.Text = "Installing PelnoMex Wi-Fi Hotspot Finder..."
+        BeginInvoke(Sub() Label1.Text = "Installing PelnoMex Wi-Fi Hotspot Finder...")
 
         'install the WiFi Hotspot Finder
         Try
-            Label2.Text = "Please wait while installing Wi-Fi Hotspot Finder drivers..."
-            Dim p As System.Diagnostics.Process = System.Diagnostics.Process.Start(InstallerLocation & "\HotspotFinderSetup.exe")
+            BeginInvoke(Sub() Label2.Text = "Please wait while installing Wi-Fi Hotspot Finder drivers...")
+            Dim p As New System.Diagnostics.Process
+            p.StartInfo.FileName = InstallerLocation & "\HotspotFinderSetup.exe"
             p.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             p.StartInfo.CreateNoWindow = True
             p.EnableRaisingEvents = True
+            p.Start()
             p.WaitForExit()
             p.Close()
 
@@ -460,14 +467,17 @@ Public Class Install
             'delete finder installer
             File.Delete(InstallerLocation & "\HotspotFinderSetup.exe")
         Catch eInstaller As Exception
+            MsgBox("Unable to install Wi-Fi Hotspot Finder" & Chr(13) & "Sorry, please try to install the PelnoMex Wi-Fi Hotspot Finder later.")
+            Application.ExitThread()
+            Application.Exit()
         End Try
 
     End Sub
 
     Private Sub FinderDownload_DownloadError(ByVal sErr As String) Handles FinderDownload.DownloadError
         MsgBox("Unable to download Hotspot Finder from hotspot-vendor.example" & Chr(13) & "Sorry, please try to install the PelnoMex Helper later.")
-        Label1.Text = "Unable to download  Wi-Fi Hotspot Finder from hotspot-vendor.example from hotspot-vendor.example"
-        Label2.Text = "Sorry, please try to install the PelnoMex Wi-Fi Hotspot Finder later."
+        BeginInvoke(Sub() Label1.Text = "Unable to download  Wi-Fi Hotspot Finder from hotspot-vendor.example from hotspot-vendor.example")
+        BeginInvoke(Sub() Label2.Text = "Sorry, please try to install the PelnoMex Wi-Fi Hotspot Finder later.")
         Application.ExitThread()
         Application.Exit()
     End Sub
@@ -494,10 +504,10 @@ Public Class Install
     Private Sub OfflineDownload_DownloadStarted() Handles OfflineDownload.DownloadStarted
         d3 = Now.ToLocalTime
 
-        XtraProgressBar2.BarMin = 0
-        XtraProgressBar2.BarMax = OfflineDownload.FileLength
-        XtraProgressBar2.BarValue = OfflineDownload.FilePosition
-        XtraProgressBar1.BarValue = XtraProgressBar1.BarValue + OfflineDownload.FilePosition / 100 / 2 ' arbitraty it must be overiden later
+        BeginInvoke(Sub() XtraProgressBar2.BarMin = 0)
+        BeginInvoke(Sub() XtraProgressBar2.BarMax = OfflineDownload.FileLength)
+        BeginInvoke(Sub() XtraProgressBar2.BarValue = OfflineDownload.FilePosition)
+        BeginInvoke(Sub() XtraProgressBar1.BarValue = XtraProgressBar1.BarValue + OfflineDownload.FilePosition / 100 / 2) ' arbitraty it must be overiden later
 
     End Sub
 
@@ -505,8 +515,8 @@ Public Class Install
         Try
             'track progress
             trcker += iByteCount
-            Label3.Text = EstimateTime(trcker)
-            Label4.Text = TransferRate(OfflineDownload.FilePosition)
+            BeginInvoke(Sub() Label3.Text = EstimateTime(trcker))
+            BeginInvoke(Sub() Label4.Text = TransferRate(OfflineDownload.FilePosition))
 
             dlprogress1 = CInt(OfflineDownload.FilePosition / 1024)
             dlprogress2 = CInt(OfflineDownload.FileLength / 1024)
@@ -522,14 +532,14 @@ Public Class Install
                 dlstring2 = Math.Round(dlprogress2, 2).ToString & "KB"
             End If
 
-            Label2.Text = "Download Progress: " & dlstring1 & " of " & dlstring2
-            Label1.Text = "Downloading " & theForms.MainForm.SelectedCountry & " hotspots offline database..."
-            XtraProgressBar1.BarValue = XtraProgressBar1.BarValue + OfflineDownload.FilePosition / 100 / 4 ' arbitraty it must be overiden later
-            XtraProgressBar2.BarValue = OfflineDownload.FilePosition
+            BeginInvoke(Sub() Label2.Text = "Download Progress: " & dlstring1 & " of " & dlstring2)
+            BeginInvoke(Sub() Label1.Text = "Downloading " & theForms.MainForm.SelectedCountry & " hotspots offline database...")
+            BeginInvoke(Sub() XtraProgressBar1.BarValue = XtraProgressBar1.BarValue + OfflineDownload.FilePosition / 100 / 4) ' arbitraty it must be overiden later
+            BeginInvoke(Sub() XtraProgressBar2.BarValue = OfflineDownload.FilePosition)
 
             If XtraProgressBar2.BarValue = XtraProgressBar2.BarMax Then
-                Label1.Text = "Extracting " & theForms.MainForm.SelectedCountry & " hotspots database..."
-                Label2.Text = "Please wait..."
+                BeginInvoke(Sub() Label1.Text = "Extracting " & theForms.MainForm.SelectedCountry & " hotspots database...")
+                BeginInvoke(Sub() Label2.Text = "Please wait...")
             End If
 
             CompleteSize = CInt(CompleteSize - OfflineDownload.FilePosition / 100 / 5)
@@ -540,8 +550,8 @@ Public Class Install
     End Sub
 
     Private Sub OfflineDownload_DownloadComplete() Handles OfflineDownload.DownloadComplete
-        Label4.Visible = False
-        Label1.Text = "Expanding PelnoMex's offline hotspots directory..."
+        BeginInvoke(Sub() Label4.Visible = False)
+        BeginInvoke(Sub() Label1.Text = "Expanding PelnoMex's offline hotspots directory...")
 
         'Expand, save directory, record file info and delete file.
         ExtractAll(OfflineLocation & "\cgi-bin", OfflineDownload.LocalFile)
@@ -549,8 +559,8 @@ Public Class Install
 
     Private Sub OfflineDownload_DownloadError(ByVal sErr As String) Handles OfflineDownload.DownloadError
         MsgBox("Unable to download " & OfflineDownload.RemoteFile.ToString & " from hotspot-vendor.example" & Chr(13) & "Sorry, please try to install the PelnoMex Helper later.")
-        Label1.Text = "Unable to download offline directory for " & theForms.MainForm.SelectedCountry & " from hotspot-vendor.example"
-        Label2.Text = "Sorry, please try to install the PelnoMex Helper later."
+        BeginInvoke(Sub() Label1.Text = "Unable to download offline directory for " & theForms.MainForm.SelectedCountry & " from hotspot-vendor.example")
+        BeginInvoke(Sub() Label2.Text = "Sorry, please try to install the PelnoMex Helper later.")
         Application.ExitThread()
         Application.Exit()
     End Sub
@@ -565,22 +575,22 @@ Public Class Install
     End Sub
 
     Private Sub HelperDownload_DownloadStarted() Handles HelperDownload.DownloadStarted
-        Label4.Visible = True
+        BeginInvoke(Sub() Label4.Visible = True)
         d3 = Now.ToLocalTime
         If theForms.MainForm.OfflineDirectory = "Skipped" Then
-            XtraProgressBar1.BarValue = CInt(XtraProgressBar1.BarMax * 0.45)
+            BeginInvoke(Sub() XtraProgressBar1.BarValue = CInt(XtraProgressBar1.BarMax * 0.45))
         End If
-        XtraProgressBar2.BarMin = 0
-        XtraProgressBar2.BarMax = HelperDownload.FileLength
-        XtraProgressBar2.BarValue = HelperDownload.FilePosition
+        BeginInvoke(Sub() XtraProgressBar2.BarMin = 0)
+        BeginInvoke(Sub() XtraProgressBar2.BarMax = HelperDownload.FileLength)
+        BeginInvoke(Sub() XtraProgressBar2.BarValue = HelperDownload.FilePosition)
 
     End Sub
 
     Private Sub HelperDownload_DownloadProgress(ByVal iByteCount As Integer, ByVal iPosition As Integer, ByVal iLength As Integer) Handles HelperDownload.DownloadProgress
         'track progress
         trcker += iByteCount
-        Label3.Text = EstimateTime(trcker)
-        Label4.Text = TransferRate(HelperDownload.FilePosition)
+        BeginInvoke(Sub() Label3.Text = EstimateTime(trcker))
+        BeginInvoke(Sub() Label4.Text = TransferRate(HelperDownload.FilePosition))
 
         dlprogress1 = CInt(HelperDownload.FilePosition / 1024)
         dlprogress2 = CInt(HelperDownload.FileLength / 1024)
@@ -596,29 +606,29 @@ Public Class Install
             dlstring2 = Math.Round(dlprogress2, 2).ToString & "KB"
         End If
 
-        Label2.Text = "Download Progress: " & dlstring1 & " of " & dlstring2
-        Label1.Text = "Downloading PelnoMex Hotspot Helper Security..."
-        XtraProgressBar1.BarValue = XtraProgressBar1.BarValue + HelperDownload.FilePosition / 100 / 1.5 ' arbitraty we'll fake it later
-        XtraProgressBar2.BarValue = HelperDownload.FilePosition
+        BeginInvoke(Sub() Label2.Text = "Download Progress: " & dlstring1 & " of " & dlstring2)
+        BeginInvoke(Sub() Label1.Text = "Downloading PelnoMex Hotspot Helper Security...")
+        BeginInvoke(Sub() XtraProgressBar1.BarValue = XtraProgressBar1.BarValue + HelperDownload.FilePosition / 100 / 1.5) ' arbitraty we'll fake it later
+        BeginInvoke(Sub() XtraProgressBar2.BarValue = HelperDownload.FilePosition)
     End Sub
 
     Private Sub HelperDownload_DownloadComplete() Handles HelperDownload.DownloadComplete
         'install helper
-        Label4.Visible = False
-        Label3.Text = ""
-        Label1.Text = "Installing PelnoMex Hotspot Helper Security..."
-        XtraProgressBar2.BarValue = CInt(XtraProgressBar2.BarMax * 0.1)
+        BeginInvoke(Sub() Label4.Visible = False)
+        BeginInvoke(Sub() Label3.Text = "")
+        BeginInvoke(Sub() Label1.Text = "Installing PelnoMex Hotspot Helper Security...")
+        BeginInvoke(Sub() XtraProgressBar2.BarValue = CInt(XtraProgressBar2.BarMax * 0.1))
         If theForms.MainForm.OfflineDirectory = "Skipped" Then
-            XtraProgressBar1.BarValue = CInt(XtraProgressBar1.BarValue + XtraProgressBar1.BarValue * 0.22)
+            BeginInvoke(Sub() XtraProgressBar1.BarValue = CInt(XtraProgressBar1.BarValue + XtraProgressBar1.BarValue * 0.22))
         End If
-        XtraProgressBar2.BarValue = CInt(XtraProgressBar2.BarMax * 0.15)
+        BeginInvoke(Sub() XtraProgressBar2.BarValue = CInt(XtraProgressBar2.BarMax * 0.15))
 
         'see if process is running and kill it before proceeding
         KillRunningProcess("PelnoMexHotspotHelper")
-        XtraProgressBar2.BarValue = CInt(XtraProgressBar2.BarMax * 0.17)
+        BeginInvoke(Sub() XtraProgressBar2.BarValue = CInt(XtraProgressBar2.BarMax * 0.17))
 
         If System.IO.Directory.Exists(HelperLocation) Then
-            Label2.Text = "Removing prior installation of PelnoMex Helper..."
+            BeginInvoke(Sub() Label2.Text = "Removing prior installation of PelnoMex Helper...")
             Try
                 CallProcess(HelperLocation & "\Uninstall.exe", "Yes")
             Catch ex As Exception
@@ -626,7 +636,7 @@ Public Class Install
             End Try
         End If
 
-        XtraProgressBar2.BarValue = CInt(XtraProgressBar2.BarMax * 0.27)
+        BeginInvoke(Sub() XtraProgressBar2.BarValue = CInt(XtraProgressBar2.BarMax * 0.27))
 
         Try
             Dim java As Process
@@ -634,27 +644,34 @@ Public Class Install
             If theForms.MainForm.HelperAcive = "1" Then
                 params = "/UN=" & theForms.MainForm.PelnoMexID.ToString & " /PW=" & theForms.MainForm.PelnoMexPassword.ToString
             End If
-            XtraProgressBar1.BarValue = CInt(XtraProgressBar1.BarValue + XtraProgressBar1.BarValue * 0.15)
-            Label2.Text = "Configuring login information for " & theForms.MainForm.PelnoMexID.ToString
-            XtraProgressBar2.BarValue = CInt(XtraProgressBar2.BarMax * 0.28)
+            BeginInvoke(Sub() XtraProgressBar1.BarValue = CInt(XtraProgressBar1.BarValue + XtraProgressBar1.BarValue * 0.15))
+            BeginInvoke(Sub() Label2.Text = "Configuring login information for " & theForms.MainForm.PelnoMexID.ToString)
+            BeginInvoke(Sub() XtraProgressBar2.BarValue = CInt(XtraProgressBar2.BarMax * 0.28))
             CallProcess(InstallerLocation & "\Notify1.exe", "No")
-            XtraProgressBar1.BarValue = CInt(XtraProgressBar1.BarValue + XtraProgressBar1.BarValue * 0.1)
-            XtraProgressBar2.BarValue = CInt(XtraProgressBar2.BarMax * 0.39)
-            Label2.Text = "Please wait while installing security software..."
-            XtraProgressBar1.BarValue = CInt(XtraProgressBar1.BarMax * 0.84)
-            Label1.Text = "Installing PelnoMex security software, this will take up to 2 minutes..."
-            XtraProgressBar2.BarValue = CInt(XtraProgressBar2.BarMax * 0.49)
+            BeginInvoke(Sub() XtraProgressBar1.BarValue = CInt(XtraProgressBar1.BarValue + XtraProgressBar1.BarValue * 0.1))
+            BeginInvoke(Sub() XtraProgressBar2.BarValue = CInt(XtraProgressBar2.BarMax * 0.39))
+            BeginInvoke(Sub() Label2.Text = "Please wait while installing security software...")
+            BeginInvoke(Sub() XtraProgressBar1.BarValue = CInt(XtraProgressBar1.BarMax * 0.84))
+            BeginInvoke(Sub() Label1.Text = "Installing PelnoMex security software, this will take up to 2 minutes...")
+            BeginInvoke(Sub() XtraProgressBar2.BarValue = CInt(XtraProgressBar2.BarMax * 0.49))
 
-            java = System.Diagnostics.Process.Start(InstallerLocation & "\HotspotHelperSetup.exe", params)
+            java = New System.Diagnostics.Process
+            java.StartInfo.FileName = InstallerLocation & "\HotspotHelperSetup.exe"
+            java.StartInfo.Arguments = params
             java.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             java.StartInfo.CreateNoWindow = True
             java.EnableRaisingEvents = True
+            java.Start()
             java.WaitForExit()
             java.Close()
 
-            XtraProgressBar2.BarValue = CInt(XtraProgressBar2.BarMax * 0.58)
-            XtraProgressBar1.BarValue = CInt(XtraProgressBar1.BarValue + XtraProgressBar1.BarValue * 0.18)
+            BeginInvoke(Sub() XtraProgressBar2.BarValue = CInt(XtraProgressBar2.BarMax * 0.58))
+            BeginInvoke(Sub() XtraProgressBar1.BarValue = CInt(XtraProgressBar1.BarValue + XtraProgressBar1.BarValue * 0.18))
         Catch exHelperSetup As Exception
+            MsgBox("Unable to install PelnoMex Hotspot Helper" & Chr(13) & "Sorry, please try to install the PelnoMex Helper later.")
+            Application.ExitThread()
+            Application.Exit()
+            Exit Sub
         End Try
 
         If theForms.MainForm.IEToolbar = "Install" Then
@@ -669,8 +686,8 @@ Public Class Install
 
     Private Sub HelperDownload_DownloadError(ByVal sErr As String) Handles HelperDownload.DownloadError
         MsgBox("Unable to download " & HelperDownload.RemoteFile.ToString & " from hotspot-vendor.example" & Chr(13) & "Sorry, please try to install the PelnoMex Helper later.")
-        Label1.Text = "Unable to download offline directory for " & theForms.MainForm.SelectedCountry & " from hotspot-vendor.example"
-        Label2.Text = "Sorry, please try to install the PelnoMex Helper later."
+        BeginInvoke(Sub() Label1.Text = "Unable to download offline directory for " & theForms.MainForm.SelectedCountry & " from hotspot-vendor.example")
+        BeginInvoke(Sub() Label2.Text = "Sorry, please try to install the PelnoMex Helper later.")
         Application.ExitThread()
         Application.Exit()
     End Sub
@@ -688,6 +705,7 @@ Public Class Install
         Dim continue1 As Integer
         Dim progressCounter As Integer
         Dim DoubleLine As String = ""
+        Dim objStream As FileStream
 
         'initialise array
         NbFiles = 0
@@ -713,10 +731,14 @@ Public Class Install
             'if no more file, quit the loop
             Do While Not (currentEntry Is Nothing)
                 'Initialize the progress bar for the extraction for each file in the download.
-                XtraProgressBar2.BarValue = 0
+                BeginInvoke(Sub() XtraProgressBar2.BarValue = 0)
 
                 'file name
                 Entry = currentEntry.Name
+                ' An entry whose name leads out of the folder fails the extraction.
+                If Not IO.Path.GetFullPath(Folder & Entry).StartsWith(IO.Path.GetFullPath(Folder)) Then
+                    Throw New IO.IOException("The entry " & Entry & " lies outside " & Folder)
+                End If
 
                 theDirArray = Entry.Split("\")
 
@@ -748,7 +770,7 @@ Public Class Install
                         DoubleLine &= "\" & tmp(continue1)
                     End If
 
-                    Label2.Text = "Expanding: " & tmp(tmp.Length - 1)
+                    BeginInvoke(Sub() Label2.Text = "Expanding: " & tmp(tmp.Length - 1))
                     If Not System.IO.Directory.Exists(Folder & DoubleLine) Then
                         'Create the folder
                         IO.Directory.CreateDirectory(Folder & DoubleLine)
@@ -756,22 +778,22 @@ Public Class Install
                 Next 'continue1
                 DoubleLine = ""
                 'the file might have already been deleted
-                Dim objStream As FileStream = File.Create(Folder & Entry)
+                objStream = File.Create(Folder & Entry)
 
                 Dim bytesRead As Integer = 2048
                 Dim data(2048) As Byte
                 'Update is slower 
-                XtraProgressBar2.BarMax = CInt(currentEntry.Size)
-                XtraProgressBar2.BarMin = 0
+                BeginInvoke(Sub() XtraProgressBar2.BarMax = CInt(currentEntry.Size))
+                BeginInvoke(Sub() XtraProgressBar2.BarMin = 0)
                 While True
                     bytesRead = zipStream.Read(data, 0, data.Length)
                     If bytesRead > 0 Then
                         objStream.Write(data, 0, bytesRead)
                         'Update Progress Bar
                         If progressCounter > 15 Then
-                            XtraProgressBar2.BarValue += (bytesRead * progressCounter)
+                            BeginInvoke(Sub() XtraProgressBar2.BarValue += (bytesRead * progressCounter))
                             Dim tmpstr1 As Integer = XtraProgressBar1.BarValue + 70
-                            XtraProgressBar1.BarValue = tmpstr1
+                            BeginInvoke(Sub() XtraProgressBar1.BarValue = tmpstr1)
                         End If
                         If progressCounter < 16 Then
                             progressCounter += 1
@@ -789,20 +811,23 @@ Public Class Install
             'finish
             zipStream.Close()
         Catch eUnzip As Exception
+            If Not objStream Is Nothing Then objStream.Close()
+            If Not zipStream Is Nothing Then zipStream.Close()
             MsgBox("Unable to expand offline directory for " & theForms.MainForm.SelectedCountry & Chr(13) & "Sorry, please try to install the PelnoMex Helper later.")
             Application.ExitThread()
             Application.Exit()
+            Exit Sub
         End Try
 
         If System.IO.File.Exists(RootLocation & "\JiOffLine.zip") Then
             IO.File.Delete(RootLocation & "\JiOffLine.zip")
         End If
-        XtraProgressBar2.BarValue = XtraProgressBar2.BarMax
-        Label1.Text = "Creating Wi-Fi Hotspot Finder shortcuts..."
+        BeginInvoke(Sub() XtraProgressBar2.BarValue = XtraProgressBar2.BarMax)
+        BeginInvoke(Sub() Label1.Text = "Creating Wi-Fi Hotspot Finder shortcuts...")
         'In this implementation we will take out all zip dependencies and encrypt the few files we have.
-        Label2.Text = "Installing PelnoMex Wi-Fi Hotspot Finder."
-        Label1.Text = "Checking offline database integrity, this should take a minute..."
-        Label2.Text = "Finalizing PelnoMex Wi-Fi Hotspot Finder installation."
+        BeginInvoke(Sub() Label2.Text = "Installing PelnoMex Wi-Fi Hotspot Finder.")
+        BeginInvoke(Sub() Label1.Text = "Checking offline database integrity, this should take a minute...")
+        BeginInvoke(Sub() Label2.Text = "Finalizing PelnoMex Wi-Fi Hotspot Finder installation.")
 
         'encrypt the offline db
         Try
@@ -833,8 +858,8 @@ Public Class Install
         End Try
 
         'Install Hotspot Finder
-        Label1.Text = "Creating Wi-Fi Hotspot Finder shortcuts..."
-        Label2.Text = "Finalizing PelnoMex Wi-Fi Hotspot Finder installation."
+        BeginInvoke(Sub() Label1.Text = "Creating Wi-Fi Hotspot Finder shortcuts...")
+        BeginInvoke(Sub() Label2.Text = "Finalizing PelnoMex Wi-Fi Hotspot Finder installation.")
         'check for running jwFinderSvc
         If Not CheckRunningProcess("jwFinderSvc") Then
             Try
@@ -880,8 +905,8 @@ Public Class Install
     'we need to run the installer that is marshalled to debug on the target machine
     Private Sub IEInstallerRunning()
         'install the IE Toolbar
-        XtraProgressBar2.BarValue = XtraProgressBar2.BarMax - XtraProgressBar2.BarMax * 0.5
-        XtraProgressBar1.BarValue = XtraProgressBar1.BarMax * 0.8
+        BeginInvoke(Sub() XtraProgressBar2.BarValue = XtraProgressBar2.BarMax - XtraProgressBar2.BarMax * 0.5)
+        BeginInvoke(Sub() XtraProgressBar1.BarValue = XtraProgressBar1.BarMax * 0.8)
 
         'force the user to close the IE before they get to the Artwork picker
         If CheckRunningProcess("IEXPLORE") Then
@@ -894,13 +919,13 @@ Public Class Install
             End If
         End If
 
-        XtraProgressBar1.BarValue = XtraProgressBar1.BarMax * 0.81
+        BeginInvoke(Sub() XtraProgressBar1.BarValue = XtraProgressBar1.BarMax * 0.81)
         If File.Exists(SystemLocation & "\PelnoMexIE.dll") Then
             Try
-                XtraProgressBar1.BarValue = XtraProgressBar1.BarMax * 0.83
-                Label1.Text = "Removing a prior verion of PelnoMex's IE Toolbar..."
-                Label2.Text = "Uninstalling a prior PelnoMex Wi-Fi IE Toolbar installation"
-                CallProcess("regsvr32 /u /s """ & SystemLocation & "\PelnoMexIE.dll" & """", "Yes")
+                BeginInvoke(Sub() XtraProgressBar1.BarValue = XtraProgressBar1.BarMax * 0.83)
+                BeginInvoke(Sub() Label1.Text = "Removing a prior verion of PelnoMex's IE Toolbar...")
+                BeginInvoke(Sub() Label2.Text = "Uninstalling a prior PelnoMex Wi-Fi IE Toolbar installation")
+                CallProcess("regsvr32", "Yes", "/u /s """ & SystemLocation & "\PelnoMexIE.dll" & """")
 
                 'kill the dir also
                 If System.IO.Directory.Exists(SystemLocation) Then
@@ -914,9 +939,9 @@ Public Class Install
             End Try
         End If
 
-        XtraProgressBar1.BarValue = XtraProgressBar1.BarMax * 0.87
-        Label1.Text = "Installing the PelnoMex Wi-Fi IE Toolbar"
-        Label2.Text = "Installing Internet Explorer Wi-Fi Toolbar"
+        BeginInvoke(Sub() XtraProgressBar1.BarValue = XtraProgressBar1.BarMax * 0.87)
+        BeginInvoke(Sub() Label1.Text = "Installing the PelnoMex Wi-Fi IE Toolbar")
+        BeginInvoke(Sub() Label2.Text = "Installing Internet Explorer Wi-Fi Toolbar")
 
         ' start explorer, create a redirect of standard output to the output stream.
         Dim psInfo As New System.Diagnostics.ProcessStartInfo(InstallerLocation & "\PelnoMexIE.exe")
@@ -928,20 +953,25 @@ Public Class Install
         Dim java As Process = System.Diagnostics.Process.Start(psInfo)
         ' Get the output stream
         Dim reader As StreamReader = java.StandardOutput
+        ' Read in the background, so that a full pipe never holds the toolbar installer up.
+        reader.ReadToEndAsync()
 
-        XtraProgressBar2.BarValue = XtraProgressBar2.BarMax
-        XtraProgressBar1.BarValue = XtraProgressBar1.BarMax * 0.96
+        BeginInvoke(Sub() XtraProgressBar2.BarValue = XtraProgressBar2.BarMax)
+        BeginInvoke(Sub() XtraProgressBar1.BarValue = XtraProgressBar1.BarMax * 0.96)
         java.WaitForExit(15000)
 
         If java.HasExited Then
-            XtraProgressBar1.BarValue = XtraProgressBar1.BarMax * 0.98
+            BeginInvoke(Sub() XtraProgressBar1.BarValue = XtraProgressBar1.BarMax * 0.98)
             Try
-                XtraProgressBar1.BarValue = XtraProgressBar1.BarMax * 0.99
+                BeginInvoke(Sub() XtraProgressBar1.BarValue = XtraProgressBar1.BarMax * 0.99)
                 Dim mi As New MethodInvoker(AddressOf Me.FinishIt)
                 Me.BeginInvoke(mi)
                 Registry.LocalMachine.DeleteSubKey("Software\Microsoft\Windows\CurrentVersion\Uninstall\XBTB08562.XBTB08562Toolbar", False)
             Catch exDeleteSetup As Exception
             End Try
+        Else
+            ' Still running after 15 s: it goes on by itself, and the installer finishes.
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.FinishIt))
         End If
     End Sub
 #End Region
@@ -1001,14 +1031,14 @@ Public Class Install
 
 
         Try
-            XtraProgressBar2.BarValue = 50
-            XtraProgressBar1.BarValue = 4
+            BeginInvoke(Sub() XtraProgressBar2.BarValue = 50)
+            BeginInvoke(Sub() XtraProgressBar1.BarValue = 4)
             psInfo.WindowStyle = ProcessWindowStyle.Hidden
             Dim myProcess As Process = Process.Start(psInfo)
             myProcess.WaitForExit()
             myController.Refresh()
-            XtraProgressBar2.BarValue = 55
-            XtraProgressBar1.BarValue = 4
+            BeginInvoke(Sub() XtraProgressBar2.BarValue = 55)
+            BeginInvoke(Sub() XtraProgressBar1.BarValue = 4)
         Catch exServiceInstall As Exception
             MsgBox("Could not start the PelnoMex Wi-Fi monitoring service" & Chr(13) & exServiceInstall.Message.ToString, MsgBoxStyle.Critical, "PelnoMex Wi-Fi Services")
             Application.ExitThread()
@@ -1017,15 +1047,15 @@ Public Class Install
 
         Try
             myController.Start()
-            XtraProgressBar2.BarValue = 60
-            XtraProgressBar1.BarValue = 4
+            BeginInvoke(Sub() XtraProgressBar2.BarValue = 60)
+            BeginInvoke(Sub() XtraProgressBar1.BarValue = 4)
 
             myController.WaitForStatus(ServiceProcess.ServiceControllerStatus.Running)
 
             WriteStartUpKey()
 
-            XtraProgressBar2.BarValue = 100
-            XtraProgressBar1.BarValue = 5
+            BeginInvoke(Sub() XtraProgressBar2.BarValue = 100)
+            BeginInvoke(Sub() XtraProgressBar1.BarValue = 5)
 
             'Pelnomex Finder
             ' add extra sanity check on killing this process ..
@@ -1035,18 +1065,18 @@ Public Class Install
 
             End Try
 
-            XtraProgressBar1.BarMax = DownloadSize
-            XtraProgressBar1.BarValue = XtraProgressBar1.BarMax * 0.06 ' arbitraty we'll fake it later
+            BeginInvoke(Sub() XtraProgressBar1.BarMax = DownloadSize)
+            BeginInvoke(Sub() XtraProgressBar1.BarValue = XtraProgressBar1.BarMax * 0.06) ' arbitraty we'll fake it later
 
             If theForms.MainForm.FFToolbar = "Install" And theForms.MainForm.FirfoxInstalled = True Then
-                XtraProgressBar2.BarValue = XtraProgressBar2.BarMax * 0.2
-                Label1.Text = "Installing the PelnoMex Wi-Fi Firefox Toolbar"
-                Label2.Text = "Installing Firefox Wi-Fi Toolbar"
-                XtraProgressBar2.BarValue = XtraProgressBar2.BarMax * 0.35
+                BeginInvoke(Sub() XtraProgressBar2.BarValue = XtraProgressBar2.BarMax * 0.2)
+                BeginInvoke(Sub() Label1.Text = "Installing the PelnoMex Wi-Fi Firefox Toolbar")
+                BeginInvoke(Sub() Label2.Text = "Installing Firefox Wi-Fi Toolbar")
+                BeginInvoke(Sub() XtraProgressBar2.BarValue = XtraProgressBar2.BarMax * 0.35)
 
                 ' install the .xpi as option off
                 CallProcess(InstallerLocation & "\PelnoMexFirefox.exe", "Yes")
-                XtraProgressBar2.BarValue = XtraProgressBar2.BarMax * 0.9
+                BeginInvoke(Sub() XtraProgressBar2.BarValue = XtraProgressBar2.BarMax * 0.9)
             End If
 
             'start the offline db and wifi hotspot finder download
@@ -1074,24 +1104,27 @@ Public Class Install
 
     Sub UnInstallService()
         'Stop services
-        XtraProgressBar2.BarValue = 35
+        BeginInvoke(Sub() XtraProgressBar2.BarValue = 35)
 
         'winxp fix, uninstall first
         psInfo.Arguments = """" & RootLocation & "\SynoVik.exe" & """" & " /u"
         Try
-            XtraProgressBar1.BarValue = 3
-            XtraProgressBar2.BarValue = XtraProgressBar2.BarValue + XtraProgressBar2.BarMax * 0.1
+            BeginInvoke(Sub() XtraProgressBar1.BarValue = 3)
+            BeginInvoke(Sub() XtraProgressBar2.BarValue = XtraProgressBar2.BarValue + XtraProgressBar2.BarMax * 0.1)
             psInfo.WindowStyle = ProcessWindowStyle.Hidden
             Dim myProcess As Process = Process.Start(psInfo)
             myProcess.WaitForExit()
             myController.Refresh()
-            XtraProgressBar1.BarValue = 4
-            XtraProgressBar2.BarValue = XtraProgressBar2.BarValue + XtraProgressBar2.BarMax * 0.1
+            BeginInvoke(Sub() XtraProgressBar1.BarValue = 4)
+            BeginInvoke(Sub() XtraProgressBar2.BarValue = XtraProgressBar2.BarValue + XtraProgressBar2.BarMax * 0.1)
         Catch exServiceUnload As Exception
-            psInfo.WindowStyle = ProcessWindowStyle.Hidden
-            Dim myProcess As Process = Process.Start(psInfo)
-            myProcess.WaitForExit()
-            myController.Refresh()
+            Try
+                psInfo.WindowStyle = ProcessWindowStyle.Hidden
+                Dim myProcess As Process = Process.Start(psInfo)
+                myProcess.WaitForExit()
+                myController.Refresh()
+            Catch exRetry As Exception
+            End Try
             MsgBox("Could not uninstall the PelnoMex Wi-Fi monitoring service" & Chr(13) & exServiceUnload.Message.ToString, MsgBoxStyle.Critical, "PelnoMex Wi-Fi Services")
         End Try
     End Sub

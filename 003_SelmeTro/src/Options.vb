@@ -92,6 +92,7 @@ Public Class Options
     Sub InstallIt()
         Try
             Button1.Enabled = False
+            Button3.Enabled = False
             ' Timer1_Tick reads this when the fade-out completes to choose the
             ' Install/Registeration path or the Agreement page.
             Me.direction = "Next"
@@ -103,7 +104,7 @@ Public Class Options
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Try
 
-            Me.Button3.Enabled = True
+            Me.Button3.Enabled = False
             Me.direction = "Back"
             Me.Timer1.Enabled = True
         Catch ex As Exception
@@ -139,6 +140,7 @@ Public Class Options
                         regkey1 = Registry.LocalMachine.OpenSubKey("SOFTWARE\PelnoMex\PelnoMex Hotspot Helper", False)
                         mypassword = regkey1.GetValue("PW", "")
                         myusername = regkey1.GetValue("UN", "")
+                        regkey1.Close()
                     Catch ex As Exception
                     End Try
                     Try
@@ -146,7 +148,7 @@ Public Class Options
                         ' and leads to the Install page; otherwise the Registeration page is
                         ' shown. If the key or values are absent, the variables stay Nothing, the
                         ' Length check throws, and the Catch below also shows Registeration.
-                        If mypassword.Length > 1 Or myusername.Length > 1 Then
+                        If mypassword.Length > 1 OrElse myusername.Length > 1 Then
                             ' Add the next page before removing this one. Once this control is
                             ' removed, Me.Parent no longer refers to the host panel.
                             Me.Parent.Controls.Add(Install.GetInstance)
@@ -288,7 +290,7 @@ Public Class Options
                 CheckBox2.Visible = True
                 Label6.Visible = True
                 CheckBox2.Location = New Point(187, reglocation)
-                Label2.Location = New Point(468, reglocation + 1)
+                Label6.Location = New Point(468, reglocation + 1)
                 reglocation = reglocation + 22
             End If
 
@@ -354,6 +356,9 @@ Public Class Options
                 Label7.Visible = False
             End If
 
+            For Each key As RegistryKey In New RegistryKey() {findereregkey, helperregkey, ietoolbarkey, fftoolbarkey, winservicekey, firefoxkey, yahoowidgetkey}
+                If Not key Is Nothing Then key.Close()
+            Next
             ' The installer quits only when all five keys exist. winservicekey is used for this
             ' check alone.
             If Not findereregkey Is Nothing And Not helperregkey Is Nothing And Not ietoolbarkey Is Nothing And Not fftoolbarkey Is Nothing And Not winservicekey Is Nothing Then
@@ -441,32 +446,32 @@ Public Class Options
         Try
             Dim IsEuropean As Integer = 0
 
-            Dim objFile2 As System.IO.StreamReader = System.IO.File.OpenText(MainForm.InstallerLocation & "\InstallerCountries.txt")
-            While objFile2.Peek <> -1
-                Dim strLine As String = objFile2.ReadLine
-                Dim sep(0) As Char
-                sep(0) = "|"c
-                Dim temp As String() = strLine.Split(sep)
-                Dim newrow As DataRow = DataTable1.NewRow
-                newrow.Item("id") = temp(0)
-                newrow.Item("country") = temp(1)
-                DataTable1.Rows.Add(newrow)
-                If IsEuropean = 0 Then
-                    Dim newrow2 As DataRow = DataTable1.NewRow
-                    newrow2.Item("id") = "EU"
-                    newrow2.Item("country") = "European Union"
-                    DataTable1.Rows.Add(newrow2)
-                    IsEuropean = IsEuropean + 1
+            Using objFile2 As System.IO.StreamReader = System.IO.File.OpenText(MainForm.InstallerLocation & "\InstallerCountries.txt")
+                While objFile2.Peek <> -1
+                    Dim strLine As String = objFile2.ReadLine
+                    Dim sep(0) As Char
+                    sep(0) = "|"c
+                    Dim temp As String() = strLine.Split(sep)
+                    Dim newrow As DataRow = DataTable1.NewRow
+                    newrow.Item("id") = temp(0)
+                    newrow.Item("country") = temp(1)
+                    DataTable1.Rows.Add(newrow)
+                    If IsEuropean = 0 Then
+                        Dim newrow2 As DataRow = DataTable1.NewRow
+                        newrow2.Item("id") = "EU"
+                        newrow2.Item("country") = "European Union"
+                        DataTable1.Rows.Add(newrow2)
+                        IsEuropean = IsEuropean + 1
 
-                    Dim newrow3 As DataRow = DataTable1.NewRow
-                    newrow3.Item("id") = "WW"
-                    newrow3.Item("country") = "All Countries"
-                    DataTable1.Rows.Add(newrow3)
-                    IsEuropean = IsEuropean + 1
-                End If
+                        Dim newrow3 As DataRow = DataTable1.NewRow
+                        newrow3.Item("id") = "WW"
+                        newrow3.Item("country") = "All Countries"
+                        DataTable1.Rows.Add(newrow3)
+                        IsEuropean = IsEuropean + 1
+                    End If
 
-            End While
-            objFile2.Close()
+                End While
+            End Using
             ComboBox1.Update()
         Catch ex As Exception
         End Try

@@ -35,9 +35,12 @@ Public Class InstallTests
         Environment.SetEnvironmentVariable("MONO_PATH", Installer)
         log = VendorLog.Start()
         MainForm.Helper = "Skipped"
+        ' As .NET checks with a debugger attached: the pages' controls are their window's thread's alone.
+        Control.CheckForIllegalCrossThreadCalls = True
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Control.CheckForIllegalCrossThreadCalls = False
         Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\PelnoMex", False)
     End Sub
 
@@ -96,6 +99,9 @@ Public Class InstallTests
         Dim helper As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\PelnoMex\PelnoMex Hotspot Helper")
         helper.SetValue("UN", New Byte() {1, 2, 3}, RegistryValueKind.Binary)
         helper.SetValue("PW", New Byte() {4, 5, 6}, RegistryValueKind.Binary)
+        ' A toolbar setup that reports much on its output and goes on for longer than the 15 s waited for.
+        IO.File.WriteAllText(Installer & "/PelnoMexIE.exe", "#!/bin/sh" & vbLf & "seq 20000 && echo PelnoMexIE.exe >> ""$PELNOMEX_VENDOR_LOG""" & vbLf & "sleep 20" & vbLf)
+        Process.Start("chmod", "+x """ & Installer & "/PelnoMexIE.exe""").WaitForExit()
         Dim controller As Object = ServiceInstallTests.Controller()
         Try
             Using ui As Gui = Installing(Nothing, "CheckBox2", "CheckBox3")
@@ -111,6 +117,29 @@ Public Class InstallTests
             controller.Stop()
             controller.WaitForStatus(1)
             ServiceInstallTests.InstallUtil(Common & "/SynoVik.exe", "/u")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AServiceThatInstallUtilCannotRemoveIsReported()
+        Environment.SetEnvironmentVariable("PELNOMEX_WINDIR", Common)
+        Registry.LocalMachine.CreateSubKey("System\CurrentControlSet\Services\PelnoMex").SetValue("ImagePath", Common & "/SynoVik.exe")
+        MainForm.Helper = "Skipped"
+        MainForm.IEToolbar = "Install"
+        ' Mono's message box disables the program's window from the thread that shows it.
+        Control.CheckForIllegalCrossThreadCalls = False
+        Try
+            Using ui As New Gui(Function() New MainForm())
+                ui.Show(ui.Do(Function() Install.GetInstance()))
+                Dim watch As Stopwatch = Stopwatch.StartNew()
+                While Not ui.MessageShown("Could not uninstall the PelnoMex Wi-Fi monitoring service") AndAlso watch.ElapsedMilliseconds < 20000
+                    Threading.Thread.Sleep(100)
+                End While
+                Assert.True(ui.MessageShown("We faild to find your .Net framework."))
+                Assert.True(ui.MessageShown("Could not uninstall the PelnoMex Wi-Fi monitoring service"))
+            End Using
+        Finally
+            Registry.LocalMachine.DeleteSubKeyTree("System\CurrentControlSet\Services\PelnoMex", False)
         End Try
     End Sub
 
