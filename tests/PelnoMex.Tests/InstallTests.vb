@@ -124,7 +124,6 @@ Public Class InstallTests
     Public Sub AServiceThatInstallUtilCannotRemoveIsReported()
         Environment.SetEnvironmentVariable("PELNOMEX_WINDIR", Common)
         Registry.LocalMachine.CreateSubKey("System\CurrentControlSet\Services\PelnoMex").SetValue("ImagePath", Common & "/SynoVik.exe")
-        MainForm.Helper = "Skipped"
         MainForm.IEToolbar = "Install"
         ' Mono's message box disables the program's window from the thread that shows it.
         Control.CheckForIllegalCrossThreadCalls = False
