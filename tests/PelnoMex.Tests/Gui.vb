@@ -47,11 +47,12 @@ Public Class Gui
                 Messages.AddRange(window.Controls.OfType(Of Label)().Select(Function(l) l.Text))
             End SyncLock
         Next
-        For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+        For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso seen.Add(f)).ToList()
             SyncLock Messages
                 Messages.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
             End SyncLock
-            box.DialogResult = DialogResult.OK
+            ' Closed on the thread that shows it: closing a box from another thread ends that thread's message loop.
+            box.BeginInvoke(Sub() box.DialogResult = DialogResult.OK)
         Next
     End Sub
 

@@ -129,11 +129,15 @@ Public Class InstallTests
         Control.CheckForIllegalCrossThreadCalls = False
         Try
             Using ui As New Gui(Function() New MainForm())
-                ui.Show(ui.Do(Function() Install.GetInstance()))
-                Dim watch As Stopwatch = Stopwatch.StartNew()
-                While Not ui.MessageShown("Could not uninstall the PelnoMex Wi-Fi monitoring service") AndAlso watch.ElapsedMilliseconds < 20000
-                    Threading.Thread.Sleep(100)
-                End While
+                Dim page As Install = ui.Do(Function() Install.GetInstance())
+                ui.Show(page)
+                ' The page's thread goes on to the install, which fails too without InstallUtil.
+                Dim worker As Threading.Thread = Nothing
+                Assert.True(ui.WaitFor(Function()
+                                           worker = CType(GetType(Install).GetField("m_clsThread", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(page), Threading.Thread)
+                                           Return worker IsNot Nothing
+                                       End Function))
+                Assert.True(worker.Join(20000))
                 Assert.True(ui.MessageShown("We faild to find your .Net framework."))
                 Assert.True(ui.MessageShown("Could not uninstall the PelnoMex Wi-Fi monitoring service"))
             End Using
