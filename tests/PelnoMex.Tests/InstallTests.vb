@@ -132,12 +132,9 @@ Public Class InstallTests
                 Dim page As Install = ui.Do(Function() Install.GetInstance())
                 ui.Show(page)
                 ' The page's thread goes on to the install, which fails too without InstallUtil.
-                Dim worker As Threading.Thread = Nothing
-                Assert.True(ui.WaitFor(Function()
-                                           worker = CType(GetType(Install).GetField("m_clsThread", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(page), Threading.Thread)
-                                           Return worker IsNot Nothing
-                                       End Function))
-                Assert.True(worker.Join(20000))
+                Dim worker As Reflection.FieldInfo = GetType(Install).GetField("m_clsThread", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Assert.True(ui.WaitFor(Function() worker.GetValue(page) IsNot Nothing))
+                Assert.True(CType(worker.GetValue(page), Threading.Thread).Join(20000))
                 Assert.True(ui.MessageShown("We faild to find your .Net framework."))
                 Assert.True(ui.MessageShown("Could not uninstall the PelnoMex Wi-Fi monitoring service"))
             End Using
