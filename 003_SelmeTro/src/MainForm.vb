@@ -287,7 +287,7 @@ Public Class MainForm
     ''' Only presses on the form's own surface reach this handler. Panel1 and the buttons take their
     ''' own mouse events, so in practice the 24-pixel strip above Panel1 is the drag handle.
     ''' </summary>
-    Private Sub Form1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
+    Private Sub MainForm_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
         Try
             If e.Button = MouseButtons.Left Then
                 mouseDownLoc.X = e.X
@@ -303,7 +303,7 @@ Public Class MainForm
     ''' (50,10) with the cursor now at (60,12) moves it 10 right and 2 down, which keeps the grab
     ''' point under the cursor.
     ''' </summary>
-    Private Sub Form1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseMove
+    Private Sub MainForm_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseMove
         Try
             If e.Button = MouseButtons.Left Then
                 Me.Left = Me.Left + (e.X - mouseDownLoc.X)
