@@ -371,7 +371,7 @@ Public Class Service1
         ' runs, and it refreshes the traffic fields before they are written.
         Me.Timer2.Enabled = False
         GetDataRcvd()
-        Dim Signal As Integer = (-85)
+        Dim Signal As Integer = WORST_RSSI
         Dim EncryptionMode As String = ""
         Try
             Try

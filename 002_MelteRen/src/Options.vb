@@ -170,18 +170,18 @@ Public Class Options
     ''' </summary>
     Private Sub JiService_t_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles JiService_t.CheckedChanged
         Dim message As String
-        If JiService_t.CheckState = 1 Then
+        If JiService_t.CheckState = CheckState.Checked Then
             Dim isIEdisplayed As Integer = 0
             ' IE and FF stay non-Nothing after Close, so this test still means the key was found
             ' at load time. The "off" flag means the user has not ticked this toolbar by clicking
             ' it.
             If IE_t.CheckState = CheckState.Unchecked And Not IE Is Nothing And IE_R = "off" Then
-                IE_t.CheckState = 1
+                IE_t.CheckState = CheckState.Checked
                 message += vbCr + "- PelnoMex Toolbar for Internet Explorer"
                 isIEdisplayed = 1
             End If
             If FF_t.CheckState = CheckState.Unchecked And Not FF Is Nothing And FF_R = "off" Then
-                FF_t.CheckState = 1
+                FF_t.CheckState = CheckState.Checked
                 message += vbCr + "- PelnoMex Toolbar for Firefox"
                 isIEdisplayed = 1
             End If
@@ -203,21 +203,21 @@ Public Class Options
     ''' JiService_t_CheckedChanged. FF_R therefore records only the user's choice.
     ''' </summary>
     Private Sub FF_t_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FF_t.Click
-        If FF_t.CheckState = 1 Then
+        If FF_t.CheckState = CheckState.Checked Then
             FF_R = "on"
         Else
             ' Setting this raises JiService_t_CheckedChanged while FF_R still holds its old value.
             ' That handler unticks any toolbar whose flag is "off", including IE.
-            JiService_t.CheckState = 0
+            JiService_t.CheckState = CheckState.Unchecked
             FF_R = "off"
         End If
     End Sub
 
     Private Sub IE_t_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles IE_t.Click
-        If IE_t.CheckState = 1 Then
+        If IE_t.CheckState = CheckState.Checked Then
             IE_R = "on"
         Else
-            JiService_t.CheckState = 0
+            JiService_t.CheckState = CheckState.Unchecked
             IE_R = "off"
         End If
     End Sub
@@ -247,35 +247,35 @@ Public Class Options
     End Sub
 
     ''' <summary>
-    ''' CheckState 1 is Checked. Each ticked component sets its Form1 flag and adds one to
-    ''' Form1.NumberOfItems for the progress screen.
+    ''' Each ticked component sets its Form1 flag and adds one to Form1.NumberOfItems for the
+    ''' progress screen.
     ''' </summary>
     Private Sub Button4_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button4.Click
-        If Finder_t.CheckState = 1 Then
+        If Finder_t.CheckState = CheckState.Checked Then
             Form1.Uninstall_Finder = True
             Form1.NumberOfItems = Form1.NumberOfItems + 1
         Else
             Form1.Uninstall_Finder = False
         End If
-        If Helper_t.CheckState = 1 Then
+        If Helper_t.CheckState = CheckState.Checked Then
             Form1.Uninstall_Helper = True
             Form1.NumberOfItems = Form1.NumberOfItems + 1
         Else
             Form1.Uninstall_Helper = False
         End If
-        If JiService_t.CheckState = 1 Then
+        If JiService_t.CheckState = CheckState.Checked Then
             Form1.Uninstall_Service = True
             Form1.NumberOfItems = Form1.NumberOfItems + 1
         Else
             Form1.Uninstall_Service = False
         End If
-        If IE_t.CheckState = 1 Then
+        If IE_t.CheckState = CheckState.Checked Then
             Form1.Uninstall_IE = True
             Form1.NumberOfItems = Form1.NumberOfItems + 1
         Else
             Form1.Uninstall_IE = False
         End If
-        If FF_t.CheckState = 1 Then
+        If FF_t.CheckState = CheckState.Checked Then
             Form1.Uninstall_FF = True
             Form1.NumberOfItems = Form1.NumberOfItems + 1
         Else
