@@ -61,8 +61,8 @@ Public Class Service1
     ''' <summary>
     ''' Signal limits in dBm used by the quality formula.
     ''' </summary>
-    Dim PERFECT_RSSI As Integer = (-20)
-    Dim WORST_RSSI As Integer = (-85)
+    Dim PERFECT_RSSI As Integer = -20
+    Dim WORST_RSSI As Integer = -85
     Dim SpotLockVersion As String = ""
     Dim WindowsTempDir As String = ""
 
@@ -255,7 +255,7 @@ Public Class Service1
                 ' more digits, that is 10 or more. If none qualifies, the last interface's values
                 ' stay in the fields. These are raw counters, so they hold running byte totals,
                 ' not per-second rates.
-                If CStr(DataRecieved).ToString.Length > 1 And CStr(DataSent).ToString.Length > 1 Then
+                If CStr(DataRecieved).Length > 1 And CStr(DataSent).Length > 1 Then
                     Exit For
                 End If
             Next
@@ -265,7 +265,7 @@ Public Class Service1
             End If
             SetProcessWorkingSetSize()
         Catch ex As Exception
-            WriteToEventLog("Error", ex.Message.ToString, 109)
+            WriteToEventLog("Error", ex.Message, 109)
             SetProcessWorkingSetSize()
         End Try
     End Sub
@@ -331,7 +331,7 @@ Public Class Service1
             VerFile.WriteLine(JavascriptFile)
             VerFile.Close()
         Catch ex As Exception
-            WriteToEventLog("Error", ex.Message.ToString, 142)
+            WriteToEventLog("Error", ex.Message, 142)
         End Try
         ' This runs even when writing the file failed. The finder starts only if no process is
         ' named jwFinderSvc (compared case-insensitively), and its handle is released at once
@@ -348,7 +348,7 @@ Public Class Service1
                     Helper.Start()
                     Helper.Close()
                 Catch ex As Exception
-                    WriteToEventLog("Error", ex.Message.ToString, 145)
+                    WriteToEventLog("Error", ex.Message, 145)
                 End Try
             End If
         End If
@@ -570,7 +570,7 @@ Public Class Service1
                     ' The table holds channels 1 to 11 in kHz, 5000 kHz apart, so 2437000 matches
                     ' index 5, which is channel 6. Any other frequency leaves Channel empty.
                     For I = 0 To UBound(Frequency)
-                        If (CDbl(Freq.ToString) = Frequency(I)) Then
+                        If (Freq = Frequency(I)) Then
                             Channel = CStr(I + 1)
                         End If
                     Next
@@ -581,7 +581,7 @@ Public Class Service1
             Oq = New ObjectQuery("SELECT * FROM MSNdis_80211_BaseServiceSetIdentifier WHERE Active = True AND InstanceName='" + EscapeWql(TheCard) + "'")
             Dim TheBSSID As Byte = 0
             Dim BSSID As String = ""
-            Dim BSSIDPosition As String = CStr(0)
+            Dim BSSIDPosition As Integer = 0
             Try
                 query = New ManagementObjectSearcher(Ms, Oq)
                 Qc = query.Get()
@@ -594,9 +594,9 @@ Public Class Service1
                             BSSID = BSSID + "0"
                         End If
                         BSSID = BSSID + Hex(TheBSSID)
-                        If CDbl(BSSIDPosition) < 5 Then
+                        If BSSIDPosition < 5 Then
                             BSSID = BSSID + ":"
-                            BSSIDPosition = CStr(CDbl(BSSIDPosition) + 1)
+                            BSSIDPosition = BSSIDPosition + 1
                         End If
                     Next
                 Next
@@ -692,7 +692,7 @@ Public Class Service1
             Try
                 ' Without an address from such an adapter, no file is written here and SynoVik.txt
                 ' is removed instead.
-                If IPAddress.ToString.Length > 2 Then
+                If IPAddress.Length > 2 Then
                     Dim HelperStatusInfo As String = "OFF"
                     If IO.File.Exists(HelperLocation + "\" + "jiwirestatus.log") Then
                         Dim objReader As IO.TextReader = IO.File.OpenText(HelperLocation + "\" + "jiwirestatus.log")
@@ -702,7 +702,7 @@ Public Class Service1
                     If Not IO.Directory.Exists(oDir) Then
                         IO.Directory.CreateDirectory(oDir)
                     End If
-                    HelperStatusInfo = HelperStatusInfo.ToString.Replace(vbCr, "").ToString
+                    HelperStatusInfo = HelperStatusInfo.Replace(vbCr, "")
                     ' Cuts the card name to 33 characters plus "...", 36 at most. TheCard is a
                     ' field, so the short name stays until the next scan sets it.
                     If TheCard.Length > 33 Then
@@ -770,11 +770,11 @@ Public Class Service1
                     CleanUpSession()
                 End If
             Catch ex As Exception
-                WriteToEventLog("Error", ex.Message.ToString, 112)
+                WriteToEventLog("Error", ex.Message, 112)
                 CleanUpSession()
             End Try
         Catch ex As Exception
-            WriteToEventLog("Error", ex.Message.ToString, 999)
+            WriteToEventLog("Error", ex.Message, 999)
         End Try
 
     End Sub
@@ -877,8 +877,8 @@ Public Class Service1
     ''' </summary>
     Public Sub CleanUpSession()
         Try
-            If IO.File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles).ToString & "\PelnoMex\SynoVik.txt") Then
-                IO.File.Delete(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles).ToString & "\PelnoMex\SynoVik.txt")
+            If IO.File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\PelnoMex\SynoVik.txt") Then
+                IO.File.Delete(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\PelnoMex\SynoVik.txt")
             End If
         Catch objException As Exception
             WriteToEventLog("Error", objException.Message, 115)
@@ -893,7 +893,7 @@ Public Class Service1
         arrProcess = Process.GetProcessesByName(sAppName)
         Dim myProcess As Process
         For Each myProcess In arrProcess
-            If myProcess.ProcessName.ToString = sAppName Then
+            If myProcess.ProcessName = sAppName Then
                 Return True
             End If
         Next

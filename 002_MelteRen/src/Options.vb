@@ -151,7 +151,7 @@ Public Class Options
                 ' With nothing left to remove, the uninstaller deletes its own program file and
                 ' the per-user Start Menu folder. It exits whether or not the deletion throws.
                 System.IO.File.Delete(RootLocation + "\ValdeRel.exe")
-                System.IO.Directory.Delete(Environment.GetFolderPath(Environment.SpecialFolder.StartMenu).ToString + "\Programs\PelnoMex Hotspot Helper", True)
+                System.IO.Directory.Delete(Environment.GetFolderPath(Environment.SpecialFolder.StartMenu) + "\Programs\PelnoMex Hotspot Helper", True)
                 Application.ExitThread()
                 Application.Exit()
             Catch ex As Exception

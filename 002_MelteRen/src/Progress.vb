@@ -8,13 +8,13 @@ Public Class Progress
     Dim myController As ServiceProcess.ServiceController
     Dim FrameWorkDirectory As String = InstUtilDir()
     Dim psInfo As New ProcessStartInfo(FrameWorkDirectory)
-    Dim OfflineLocation As String = Environment.GetFolderPath((Environment.SpecialFolder.ProgramFiles)) & "\PelnoMex\Hotspot Finder"
-    Dim RootLocation As String = Environment.GetFolderPath((Environment.SpecialFolder.ProgramFiles)) & "\PelnoMex"
-    Dim InstallerLocation As String = Environment.GetFolderPath((Environment.SpecialFolder.ProgramFiles)) & "\PelnoMex\Installer"
-    Dim SystemLocation As String = Environment.GetFolderPath((Environment.SpecialFolder.ProgramFiles)) & "\PelnoMex\PelnoMexIE"
-    Dim TempLocation As String = Environment.GetFolderPath((Environment.SpecialFolder.ProgramFiles)) & "\PelnoMex\Temp"
-    Dim HelperLocation As String = Environment.GetFolderPath((Environment.SpecialFolder.ProgramFiles)) & "\PelnoMex\Hotspot Helper"
-    Dim FFLocation As String = Environment.GetFolderPath((Environment.SpecialFolder.ProgramFiles)) & "\PelnoMex\PelnoMexFF"
+    Dim OfflineLocation As String = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\PelnoMex\Hotspot Finder"
+    Dim RootLocation As String = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\PelnoMex"
+    Dim InstallerLocation As String = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\PelnoMex\Installer"
+    Dim SystemLocation As String = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\PelnoMex\PelnoMexIE"
+    Dim TempLocation As String = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\PelnoMex\Temp"
+    Dim HelperLocation As String = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\PelnoMex\Hotspot Helper"
+    Dim FFLocation As String = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\PelnoMex\PelnoMexFF"
 
     Private Finder As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\PelnoMex\Hotspot Finder", False)
     Private IE As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\PelnoMex\IE Toolbar", False)
@@ -214,8 +214,8 @@ Public Class Progress
 
             Try
                 Registry.LocalMachine.DeleteSubKey("Software\Microsoft\Windows\CurrentVersion\Uninstall\PelnoMexHotspotSuite")
-                System.IO.File.Delete(Environment.GetFolderPath((Environment.SpecialFolder.StartMenu)).ToString & "\Programs\PelnoMex Hotspot Helper\Uninstall Helper Components.lnk")
-                System.IO.Directory.Delete(Environment.GetFolderPath((Environment.SpecialFolder.StartMenu)).ToString & "\Programs\PelnoMex Hotspot Helper", True)
+                System.IO.File.Delete(Environment.GetFolderPath(Environment.SpecialFolder.StartMenu) & "\Programs\PelnoMex Hotspot Helper\Uninstall Helper Components.lnk")
+                System.IO.Directory.Delete(Environment.GetFolderPath(Environment.SpecialFolder.StartMenu) & "\Programs\PelnoMex Hotspot Helper", True)
                 System.IO.File.Delete(RootLocation & "\PelnoMexRemove.exe")
                 BeginInvoke(Sub() XtraProgressBar2.BarMax += 25)
                 CallProcess(RootLocation & "\JHSUinstall.exe", "No")
@@ -274,7 +274,7 @@ Public Class Progress
             uninstallProcess.WaitForExit()
             myController.Refresh()
 
-            MsgBox("Could not uninstall the PelnoMex Wi-Fi monitoring service" & vbCr & ex.Message.ToString, MsgBoxStyle.Critical, "PelnoMex Wi-Fi Services")
+            MsgBox("Could not uninstall the PelnoMex Wi-Fi monitoring service" & vbCr & ex.Message, MsgBoxStyle.Critical, "PelnoMex Wi-Fi Services")
         End Try
     End Sub
 

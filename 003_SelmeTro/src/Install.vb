@@ -142,7 +142,7 @@ Public Class Install
         bytespersecond = currentVal / d2.ToLocalTime().Subtract(d1.ToLocalTime()).TotalSeconds
         secondsremaining = (DownloadSize - currentVal) / bytespersecond
         Dim ts As New TimeSpan(0, 0, CInt(secondsremaining))
-        tmpstr = FormatTimeSpan(ts, True).ToString()
+        tmpstr = FormatTimeSpan(ts, True)
 
         Return tmpstr & " remaining download time"
     End Function
@@ -241,7 +241,7 @@ Public Class Install
             If countrysize > 0 Then
                 DownloadSize += countrysize
             Else
-                theForms.MainForm.DoMessage("Sorry, unable to download the offline hotspot database for " & theForms.MainForm.SelectedCountry.ToString & " from hotspot-vendor.example.  Please try again later.")
+                theForms.MainForm.DoMessage("Sorry, unable to download the offline hotspot database for " & theForms.MainForm.SelectedCountry & " from hotspot-vendor.example.  Please try again later.")
             End If
         End If
 
@@ -558,7 +558,7 @@ Public Class Install
     End Sub
 
     Private Sub OfflineDownload_DownloadError(ByVal sErr As String) Handles OfflineDownload.DownloadError
-        MsgBox("Unable to download " & OfflineDownload.RemoteFile.ToString & " from hotspot-vendor.example" & Chr(13) & "Sorry, please try to install the PelnoMex Helper later.")
+        MsgBox("Unable to download " & OfflineDownload.RemoteFile & " from hotspot-vendor.example" & Chr(13) & "Sorry, please try to install the PelnoMex Helper later.")
         BeginInvoke(Sub() Label1.Text = "Unable to download offline directory for " & theForms.MainForm.SelectedCountry & " from hotspot-vendor.example")
         BeginInvoke(Sub() Label2.Text = "Sorry, please try to install the PelnoMex Helper later.")
         Application.ExitThread()
@@ -642,10 +642,10 @@ Public Class Install
             Dim java As Process
             Dim params As String = ""
             If theForms.MainForm.HelperAcive = "1" Then
-                params = "/UN=" & theForms.MainForm.PelnoMexID.ToString & " /PW=" & theForms.MainForm.PelnoMexPassword.ToString
+                params = "/UN=" & theForms.MainForm.PelnoMexID & " /PW=" & theForms.MainForm.PelnoMexPassword
             End If
             BeginInvoke(Sub() XtraProgressBar1.BarValue = CInt(XtraProgressBar1.BarValue + XtraProgressBar1.BarValue * 0.15))
-            BeginInvoke(Sub() Label2.Text = "Configuring login information for " & theForms.MainForm.PelnoMexID.ToString)
+            BeginInvoke(Sub() Label2.Text = "Configuring login information for " & theForms.MainForm.PelnoMexID)
             BeginInvoke(Sub() XtraProgressBar2.BarValue = CInt(XtraProgressBar2.BarMax * 0.28))
             CallProcess(InstallerLocation & "\Notify1.exe", "No")
             BeginInvoke(Sub() XtraProgressBar1.BarValue = CInt(XtraProgressBar1.BarValue + XtraProgressBar1.BarValue * 0.1))
@@ -685,7 +685,7 @@ Public Class Install
     End Sub
 
     Private Sub HelperDownload_DownloadError(ByVal sErr As String) Handles HelperDownload.DownloadError
-        MsgBox("Unable to download " & HelperDownload.RemoteFile.ToString & " from hotspot-vendor.example" & Chr(13) & "Sorry, please try to install the PelnoMex Helper later.")
+        MsgBox("Unable to download " & HelperDownload.RemoteFile & " from hotspot-vendor.example" & Chr(13) & "Sorry, please try to install the PelnoMex Helper later.")
         BeginInvoke(Sub() Label1.Text = "Unable to download offline directory for " & theForms.MainForm.SelectedCountry & " from hotspot-vendor.example")
         BeginInvoke(Sub() Label2.Text = "Sorry, please try to install the PelnoMex Helper later.")
         Application.ExitThread()
@@ -1040,7 +1040,7 @@ Public Class Install
             BeginInvoke(Sub() XtraProgressBar2.BarValue = 55)
             BeginInvoke(Sub() XtraProgressBar1.BarValue = 4)
         Catch exServiceInstall As Exception
-            MsgBox("Could not start the PelnoMex Wi-Fi monitoring service" & Chr(13) & exServiceInstall.Message.ToString, MsgBoxStyle.Critical, "PelnoMex Wi-Fi Services")
+            MsgBox("Could not start the PelnoMex Wi-Fi monitoring service" & Chr(13) & exServiceInstall.Message, MsgBoxStyle.Critical, "PelnoMex Wi-Fi Services")
             Application.ExitThread()
             Application.Exit()
         End Try
@@ -1096,7 +1096,7 @@ Public Class Install
                 DoDownloadFinder()
             End If
         Catch exError As Exception
-            MsgBox(exError.Message.ToString & "Could not start the PelnoMex Wi-Fi monitoring service", MsgBoxStyle.Critical, "PelnoMex Wi-Fi Services")
+            MsgBox(exError.Message & "Could not start the PelnoMex Wi-Fi monitoring service", MsgBoxStyle.Critical, "PelnoMex Wi-Fi Services")
             Application.ExitThread()
             Application.Exit()
         End Try
@@ -1125,7 +1125,7 @@ Public Class Install
                 myController.Refresh()
             Catch exRetry As Exception
             End Try
-            MsgBox("Could not uninstall the PelnoMex Wi-Fi monitoring service" & Chr(13) & exServiceUnload.Message.ToString, MsgBoxStyle.Critical, "PelnoMex Wi-Fi Services")
+            MsgBox("Could not uninstall the PelnoMex Wi-Fi monitoring service" & Chr(13) & exServiceUnload.Message, MsgBoxStyle.Critical, "PelnoMex Wi-Fi Services")
         End Try
     End Sub
 
