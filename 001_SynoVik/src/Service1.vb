@@ -207,13 +207,12 @@ Public Class Service1
     ''' </summary>
     Public Shared ReadOnly Property IdleTimeInTicks() As Integer
         Get
-            Dim rtnVal As Integer
             Dim lastIn As New LASTINPUTINFO
             lastIn.cbSize = Marshal.SizeOf(lastIn)
             If GetLastInputInfo(lastIn) Then
                 Return Environment.TickCount - lastIn.dwTime
             End If
-            Return rtnVal
+            Return 0
         End Get
     End Property
 #End Region
@@ -273,7 +272,6 @@ Public Class Service1
     Public Sub GetWiFiInfoOffline()
         Dim Reader As IO.StreamReader
         Dim FromJavascript As String
-        Dim theContent As String
         Dim strSplit As Char
         Dim FoundSplit(), Column() As String
         Dim WiFiHelperInfo As String = ""
@@ -287,12 +285,11 @@ Public Class Service1
                     Reader = New IO.StreamReader(Me.FinderLocation + "\" + "jwFinderSvc.ini")
                     FromJavascript = Reader.ReadToEnd
                     Reader.Close()
-                    theContent = FromJavascript
                     strSplit = ControlChars.Cr
                     ' The ini needs at least four CR-separated lines, and the fourth must contain
                     ' a tab. The text after the first tab is used as the port after "localhost:".
                     ' Otherwise indexing throws, event 142 is logged and no file is written.
-                    FoundSplit = theContent.Split(strSplit)
+                    FoundSplit = FromJavascript.Split(strSplit)
                     strSplit = ControlChars.Tab
                     Column = FoundSplit(3).Split(strSplit)
                     WiFiHelperInfo = "http://localhost:" + Column(1).Trim + "/cgi-bin/landing.html"
@@ -786,16 +783,8 @@ Public Class Service1
     ''' Any nonzero return counts as connected. The flags it returns are not examined.
     ''' </summary>
     Public Function IsConnected() As Boolean
-        Dim IsConn As Boolean
         Dim CoState As Int32 = 0
-        Dim lngReturn As Int32
-        lngReturn = InternetGetConnectedState(CoState, 0)
-        If lngReturn <> 0 Then
-            IsConn = True
-        Else
-            IsConn = False
-        End If
-        Return IsConn
+        Return InternetGetConnectedState(CoState, 0) <> 0
     End Function
 
     ''' <summary>
@@ -816,21 +805,16 @@ Public Class Service1
     ''' </summary>
     Private Function FormatBytes(ByVal dblBytes As Double) As String
         Dim myString As String
-        Dim dblHold As Double
         Try
             Select Case dblBytes
                 Case Is >= 1073741824
-                    dblHold = (dblBytes / 1073741824)
-                    myString = FormatNumber(dblHold, 2) + "GB"
+                    myString = FormatNumber(dblBytes / 1073741824, 2) + "GB"
                 Case 1048576 To 1073741823
-                    dblHold = (dblBytes / 1048576)
-                    myString = FormatNumber(dblHold, 2) + "MB"
+                    myString = FormatNumber(dblBytes / 1048576, 2) + "MB"
                 Case 1024 To 1048575
-                    dblHold = (dblBytes / 1024)
-                    myString = FormatNumber(dblHold, 2) + "KB"
+                    myString = FormatNumber(dblBytes / 1024, 2) + "KB"
                 Case 0 To 1023
-                    dblHold = dblBytes
-                    myString = FormatNumber(dblHold, 2) + "bytes"
+                    myString = FormatNumber(dblBytes, 2) + "bytes"
                 Case Else
                     myString = ""
             End Select
@@ -937,8 +921,6 @@ Public Class Service1
     ''' connection state. Later errors only trim the working set. "Info" messages have no limit.
     ''' </summary>
     Private Sub WriteToEventLog(ByVal MessageType As String, ByVal TheMessage As String, ByVal EventID As Integer)
-        Dim objEventLog As New EventLog
-        objEventLog.Source = "PelnoMex"
         If MessageType = "Info" Then
             System.Diagnostics.EventLog.WriteEntry("PelnoMex", TheMessage, EventLogEntryType.Information, EventID)
         End If

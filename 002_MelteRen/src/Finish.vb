@@ -70,11 +70,10 @@ Public Class Finish
             Else
                 userNameV = TextBox2.Text.Trim
             End If
-            Dim test As String
             Try
                 ' Message and sender are URL-encoded because SendMail puts them into a query
                 ' string.
-                test = SendMail(HttpUtility.UrlEncode(TextBox1.Text & Environment.NewLine _
+                SendMail(HttpUtility.UrlEncode(TextBox1.Text & Environment.NewLine _
                                                       & Environment.NewLine _
                                                       & "-------------------------------------------------------" & Environment.NewLine _
                                                       & userData), HttpUtility.UrlEncode(userNameV))

@@ -135,16 +135,14 @@ Public Class Install
 
     Public Function EstimateTime(ByVal currentVal As Integer)
 
-        Dim tmpstr As String
         d2 = Now.ToLocalTime()
 
         'time 1, time 2, completed so far
         bytespersecond = currentVal / d2.ToLocalTime().Subtract(d1.ToLocalTime()).TotalSeconds
         secondsremaining = (DownloadSize - currentVal) / bytespersecond
         Dim ts As New TimeSpan(0, 0, CInt(secondsremaining))
-        tmpstr = FormatTimeSpan(ts, True)
 
-        Return tmpstr & " remaining download time"
+        Return FormatTimeSpan(ts, True) & " remaining download time"
     End Function
 
     Public Function TransferRate(ByVal currentVal As Integer)
@@ -262,9 +260,8 @@ Public Class Install
         Timer3.Enabled = True
 
         ' Try and track usage information
-        Dim trackSize As Integer
         Try
-            trackSize = GetDownloadSize("http://www.hotspot-vendor.example/install-track.htm?installer=true")
+            GetDownloadSize("http://www.hotspot-vendor.example/install-track.htm?installer=true")
         Catch ex As Exception
 
         End Try
@@ -792,8 +789,8 @@ Public Class Install
                         'Update Progress Bar
                         If progressCounter > 15 Then
                             BeginInvoke(Sub() XtraProgressBar2.BarValue += (bytesRead * progressCounter))
-                            Dim tmpstr1 As Integer = XtraProgressBar1.BarValue + 70
-                            BeginInvoke(Sub() XtraProgressBar1.BarValue = tmpstr1)
+                            Dim barValue As Integer = XtraProgressBar1.BarValue + 70
+                            BeginInvoke(Sub() XtraProgressBar1.BarValue = barValue)
                         End If
                         If progressCounter < 16 Then
                             progressCounter += 1
@@ -1204,11 +1201,8 @@ Public Class Install
     'detect internet connection
     Public Function IsConnected() As Boolean
         Dim dwFlags As Integer = 0
-        Dim blnReturn As Boolean = False
 
-        blnReturn = InternetGetConnectedState(dwFlags, 0)
-
-        Return blnReturn
+        Return InternetGetConnectedState(dwFlags, 0)
     End Function
 
     'cycle the panel pictures while the installation is running

@@ -79,8 +79,7 @@ Public Class Options
 
             ' Queued with BeginInvoke so the fade starts only after this click handler has
             ' returned and the Main* fields above are all set.
-            Dim TestDelegate As New MethodInvoker(AddressOf InstallIt)
-            Me.BeginInvoke(TestDelegate)
+            Me.BeginInvoke(New MethodInvoker(AddressOf InstallIt))
 
 
         Catch ex As Exception
