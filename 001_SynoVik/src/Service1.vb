@@ -271,7 +271,7 @@ Public Class Service1
 
     Public Sub GetWiFiInfoOffline()
         Dim Reader As IO.StreamReader
-        Dim FromJavascript As String
+        Dim IniText As String
         Dim strSplit As Char
         Dim FoundSplit(), Column() As String
         Dim WiFiHelperInfo As String = ""
@@ -283,13 +283,13 @@ Public Class Service1
                 UserConneced = UserConneced + "Installed"
                 If IO.File.Exists(Me.FinderLocation + "\" + "jwFinderSvc.ini") Then
                     Reader = New IO.StreamReader(Me.FinderLocation + "\" + "jwFinderSvc.ini")
-                    FromJavascript = Reader.ReadToEnd
+                    IniText = Reader.ReadToEnd
                     Reader.Close()
                     strSplit = ControlChars.Cr
                     ' The ini needs at least four CR-separated lines, and the fourth must contain
                     ' a tab. The text after the first tab is used as the port after "localhost:".
                     ' Otherwise indexing throws, event 142 is logged and no file is written.
-                    FoundSplit = FromJavascript.Split(strSplit)
+                    FoundSplit = IniText.Split(strSplit)
                     strSplit = ControlChars.Tab
                     Column = FoundSplit(3).Split(strSplit)
                     WiFiHelperInfo = "http://localhost:" + Column(1).Trim + "/cgi-bin/landing.html"
@@ -334,16 +334,16 @@ Public Class Service1
         ' named jwFinderSvc (compared case-insensitively), and its handle is released at once
         ' without waiting.
         If IO.File.Exists(Me.FinderLocation + "\" + "jwFinderSvc.exe") Then
-            Dim Helper As System.Diagnostics.Process
+            Dim Finder As System.Diagnostics.Process
             If Not CheckRunningProcess("jwFinderSvc") Then
                 Try
-                    Helper = New System.Diagnostics.Process()
-                    Helper.StartInfo.FileName = Me.FinderLocation + "\" + "jwFinderSvc.exe"
-                    Helper.StartInfo.UseShellExecute = True
-                    Helper.StartInfo.WindowStyle = ProcessWindowStyle.Normal
-                    Helper.StartInfo.WorkingDirectory = Me.FinderLocation
-                    Helper.Start()
-                    Helper.Close()
+                    Finder = New System.Diagnostics.Process()
+                    Finder.StartInfo.FileName = Me.FinderLocation + "\" + "jwFinderSvc.exe"
+                    Finder.StartInfo.UseShellExecute = True
+                    Finder.StartInfo.WindowStyle = ProcessWindowStyle.Normal
+                    Finder.StartInfo.WorkingDirectory = Me.FinderLocation
+                    Finder.Start()
+                    Finder.Close()
                 Catch ex As Exception
                     WriteToEventLog("Error", ex.Message, 145)
                 End Try
@@ -434,9 +434,9 @@ Public Class Service1
                         For Each TheHs As ManagementObject In Mos2.Get()
                             ' Bytes outside 32..126, zeros included, are dropped, so only the
                             ' printable ASCII part of the SSID is kept.
-                            For Each Mystring As Decimal In TheHs("Ndis80211SsId")
-                                If Mystring > 31 And Mystring < 127 Then
-                                    ssid = ssid + Chr(Convert.ToInt32(Mystring))
+                            For Each SsidByte As Decimal In TheHs("Ndis80211SsId")
+                                If SsidByte > 31 And SsidByte < 127 Then
+                                    ssid = ssid + Chr(Convert.ToInt32(SsidByte))
                                 End If
                             Next
                             ' Converts the reading sig (dBm) to a percentage over a fixed -20 to
@@ -705,20 +705,20 @@ Public Class Service1
                     If TheCard.Length > 33 Then
                         TheCard = TheCard.Substring(0, 33) + "..."
                     End If
-                    Dim WFcheck As String = ""
+                    Dim UserName As String = ""
                     Try
                         ' A missing key makes OpenSubKey return Nothing. The call on it then
                         ' throws and the value stays empty.
-                        Dim SubWFCheck As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\PelnoMex", False)
-                        WFcheck = CStr(SubWFCheck.GetValue("username"))
-                        SubWFCheck.Close()
+                        Dim SubKey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\PelnoMex", False)
+                        UserName = CStr(SubKey.GetValue("username"))
+                        SubKey.Close()
                     Catch ex As Exception
                     End Try
                     Dim clientMode As String = ""
                     Try
-                        Dim SubWFCheck As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\PelnoMex\PelnoMex Hotspot Helper", False)
-                        clientMode = CStr(SubWFCheck.GetValue("Mode"))
-                        SubWFCheck.Close()
+                        Dim SubKey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\PelnoMex\PelnoMex Hotspot Helper", False)
+                        clientMode = CStr(SubKey.GetValue("Mode"))
+                        SubKey.Close()
                     Catch ex As Exception
                     End Try
                     Dim JavascriptFile As String
@@ -756,7 +756,7 @@ Public Class Service1
                     JavascriptFile = JavascriptFile + "WiFiInfoArray[21] = '" + HelperStatusInfo.Replace(vbCr, "").Trim + "'" + ";" + ControlChars.Cr
                     JavascriptFile = JavascriptFile + "WiFiInfoArray[22] = '" + UserConneced + "'" + ";" + ControlChars.Cr
                     JavascriptFile = JavascriptFile + "WiFiInfoArray[23] = ''" + ";" + ControlChars.Cr
-                    JavascriptFile = JavascriptFile + "WiFiInfoArray[24] = '" + WFcheck + "'" + ";" + ControlChars.Cr
+                    JavascriptFile = JavascriptFile + "WiFiInfoArray[24] = '" + UserName + "'" + ";" + ControlChars.Cr
                     JavascriptFile = JavascriptFile + "WiFiInfoArray[25] = '" + clientMode + "'" + ";" + ControlChars.Cr
                     ' CreateText replaces the whole file each time.
                     Dim VerFile As IO.StreamWriter = IO.File.CreateText(oDir + "\PelnoZaInfo.js")

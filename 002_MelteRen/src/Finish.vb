@@ -11,7 +11,7 @@ Public Class Finish
 
     Private Shared panelInstance As Finish
 
-    Private UserName As Microsoft.Win32.RegistryKey
+    Private PelnoMexKey As Microsoft.Win32.RegistryKey
     Private userData As String = ""
     Private userNameV As String = ""
     Private userversion As String = ""
@@ -44,10 +44,10 @@ Public Class Finish
             Try
                 ' Opened read-only. If the key is missing, userData stays empty and only the
                 ' user's message is sent.
-                UserName = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\PelnoMex", False)
-                If Not UserName Is Nothing Then
-                    userNameV = UserName.GetValue("username", "")
-                    userversion = UserName.GetValue("Version", "")
+                PelnoMexKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\PelnoMex", False)
+                If Not PelnoMexKey Is Nothing Then
+                    userNameV = PelnoMexKey.GetValue("username", "")
+                    userversion = PelnoMexKey.GetValue("Version", "")
                     userData = "User Name: " & userNameV & Environment.NewLine _
                     & "Installer Version: " & userversion & Environment.NewLine _
                     & "Helper Version: " & Form1.HelperVersion & Environment.NewLine _
@@ -57,7 +57,7 @@ Public Class Finish
                     & "FF Toolbar Version: " & Form1.FFVersion & Environment.NewLine _
                     & "OS: " & Environment.OSVersion.ToString & Environment.NewLine _
                     & ".NET Ver: " & Environment.Version.ToString
-                    UserName.Close()
+                    PelnoMexKey.Close()
                 End If
             Catch ex As Exception
                 ex = Nothing

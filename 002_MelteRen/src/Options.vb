@@ -171,21 +171,21 @@ Public Class Options
     Private Sub JiService_t_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles JiService_t.CheckedChanged
         Dim message As String
         If JiService_t.CheckState = CheckState.Checked Then
-            Dim isIEdisplayed As Integer = 0
+            Dim isToolbarListed As Integer = 0
             ' IE and FF stay non-Nothing after Close, so this test still means the key was found
             ' at load time. The "off" flag means the user has not ticked this toolbar by clicking
             ' it.
             If IE_t.CheckState = CheckState.Unchecked And Not IE Is Nothing And IE_R = "off" Then
                 IE_t.CheckState = CheckState.Checked
                 message += vbCr + "- PelnoMex Toolbar for Internet Explorer"
-                isIEdisplayed = 1
+                isToolbarListed = 1
             End If
             If FF_t.CheckState = CheckState.Unchecked And Not FF Is Nothing And FF_R = "off" Then
                 FF_t.CheckState = CheckState.Checked
                 message += vbCr + "- PelnoMex Toolbar for Firefox"
-                isIEdisplayed = 1
+                isToolbarListed = 1
             End If
-            If isIEdisplayed = 1 Then
+            If isToolbarListed = 1 Then
                 MsgBox("The folowing plug-in(s) needs the PelnoMex Windows Service to operate." + vbCr + "The following will be uninstalled if you uninstall the PelnoMex Windows Service:" + vbCr + message, MsgBoxStyle.Information, "PelnoMex Helper Uninstaller")
             End If
         Else

@@ -57,13 +57,13 @@ Public Class Install
     Private DownloadSize As Integer = 0
     Private CompleteSize As Integer = 0
     ' Downlaod info
-    Private d1 As DateTime
-    Private d2 As DateTime
-    Private d3 As DateTime
+    Private downloadStartTime As DateTime
+    Private progressTime As DateTime
+    Private fileStartTime As DateTime
     Private secondsremaining As Double
     Private bytespersecond As Double
     Private completiontime As DateTime
-    Private trcker As Integer = 0
+    Private downloadedBytes As Integer = 0
     Private dlprogress1 As Integer
     Private dlprogress2 As Integer
     Private dlstring1 As String
@@ -135,10 +135,10 @@ Public Class Install
 
     Public Function EstimateTime(ByVal currentVal As Integer)
 
-        d2 = Now.ToLocalTime()
+        progressTime = Now.ToLocalTime()
 
-        'time 1, time 2, completed so far
-        bytespersecond = currentVal / d2.ToLocalTime().Subtract(d1.ToLocalTime()).TotalSeconds
+        'start time, this time, completed so far
+        bytespersecond = currentVal / progressTime.ToLocalTime().Subtract(downloadStartTime.ToLocalTime()).TotalSeconds
         secondsremaining = (DownloadSize - currentVal) / bytespersecond
         Dim ts As New TimeSpan(0, 0, CInt(secondsremaining))
 
@@ -147,10 +147,10 @@ Public Class Install
 
     Public Function TransferRate(ByVal currentVal As Integer)
         Dim kbpersecond As Double
-        d2 = Now.ToLocalTime()
+        progressTime = Now.ToLocalTime()
 
-        'time 1, time 2, completed so far
-        bytespersecond = currentVal / d2.ToLocalTime().Subtract(d1.ToLocalTime()).TotalSeconds
+        'start time, this time, completed so far
+        bytespersecond = currentVal / progressTime.ToLocalTime().Subtract(downloadStartTime.ToLocalTime()).TotalSeconds
         kbpersecond = bytespersecond / 1024
 
         Return kbpersecond.ToString("##.00'kb/sec.'")
@@ -244,7 +244,7 @@ Public Class Install
         End If
 
         'start timer
-        d1 = Now.ToLocalTime()
+        downloadStartTime = Now.ToLocalTime()
 
         'thread off the services
         m_clsThread = New System.Threading.Thread(AddressOf Me.DoPelnoMexServices)
@@ -403,7 +403,7 @@ Public Class Install
     End Sub
 
     Private Sub FinderDownload_DownloadStarted() Handles FinderDownload.DownloadStarted
-        d3 = Now.ToLocalTime
+        fileStartTime = Now.ToLocalTime
 
         BeginInvoke(Sub() XtraProgressBar1.BarMax = DownloadSize)
         BeginInvoke(Sub() XtraProgressBar2.BarMin = 0)
@@ -415,8 +415,8 @@ Public Class Install
         Try
             'track progress
 
-            trcker += iByteCount
-            BeginInvoke(Sub() Label3.Text = EstimateTime(trcker))
+            downloadedBytes += iByteCount
+            BeginInvoke(Sub() Label3.Text = EstimateTime(downloadedBytes))
             BeginInvoke(Sub() Label4.Text = TransferRate(FinderDownload.FilePosition))
 
             dlprogress1 = CInt(FinderDownload.FilePosition / 1024)
@@ -499,7 +499,7 @@ Public Class Install
     End Sub
 
     Private Sub OfflineDownload_DownloadStarted() Handles OfflineDownload.DownloadStarted
-        d3 = Now.ToLocalTime
+        fileStartTime = Now.ToLocalTime
 
         BeginInvoke(Sub() XtraProgressBar2.BarMin = 0)
         BeginInvoke(Sub() XtraProgressBar2.BarMax = OfflineDownload.FileLength)
@@ -511,8 +511,8 @@ Public Class Install
     Private Sub OfflineDownload_DownloadProgress(ByVal iByteCount As Integer, ByVal iPosition As Integer, ByVal iLength As Integer) Handles OfflineDownload.DownloadProgress
         Try
             'track progress
-            trcker += iByteCount
-            BeginInvoke(Sub() Label3.Text = EstimateTime(trcker))
+            downloadedBytes += iByteCount
+            BeginInvoke(Sub() Label3.Text = EstimateTime(downloadedBytes))
             BeginInvoke(Sub() Label4.Text = TransferRate(OfflineDownload.FilePosition))
 
             dlprogress1 = CInt(OfflineDownload.FilePosition / 1024)
@@ -573,7 +573,7 @@ Public Class Install
 
     Private Sub HelperDownload_DownloadStarted() Handles HelperDownload.DownloadStarted
         BeginInvoke(Sub() Label4.Visible = True)
-        d3 = Now.ToLocalTime
+        fileStartTime = Now.ToLocalTime
         If theForms.MainForm.OfflineDirectory = "Skipped" Then
             BeginInvoke(Sub() XtraProgressBar1.BarValue = CInt(XtraProgressBar1.BarMax * 0.45))
         End If
@@ -585,8 +585,8 @@ Public Class Install
 
     Private Sub HelperDownload_DownloadProgress(ByVal iByteCount As Integer, ByVal iPosition As Integer, ByVal iLength As Integer) Handles HelperDownload.DownloadProgress
         'track progress
-        trcker += iByteCount
-        BeginInvoke(Sub() Label3.Text = EstimateTime(trcker))
+        downloadedBytes += iByteCount
+        BeginInvoke(Sub() Label3.Text = EstimateTime(downloadedBytes))
         BeginInvoke(Sub() Label4.Text = TransferRate(HelperDownload.FilePosition))
 
         dlprogress1 = CInt(HelperDownload.FilePosition / 1024)
@@ -636,7 +636,7 @@ Public Class Install
         BeginInvoke(Sub() XtraProgressBar2.BarValue = CInt(XtraProgressBar2.BarMax * 0.27))
 
         Try
-            Dim java As Process
+            Dim helperSetup As Process
             Dim params As String = ""
             If theForms.MainForm.HelperAcive = "1" Then
                 params = "/UN=" & theForms.MainForm.PelnoMexID & " /PW=" & theForms.MainForm.PelnoMexPassword
@@ -652,15 +652,15 @@ Public Class Install
             BeginInvoke(Sub() Label1.Text = "Installing PelnoMex security software, this will take up to 2 minutes...")
             BeginInvoke(Sub() XtraProgressBar2.BarValue = CInt(XtraProgressBar2.BarMax * 0.49))
 
-            java = New System.Diagnostics.Process
-            java.StartInfo.FileName = InstallerLocation & "\HotspotHelperSetup.exe"
-            java.StartInfo.Arguments = params
-            java.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-            java.StartInfo.CreateNoWindow = True
-            java.EnableRaisingEvents = True
-            java.Start()
-            java.WaitForExit()
-            java.Close()
+            helperSetup = New System.Diagnostics.Process
+            helperSetup.StartInfo.FileName = InstallerLocation & "\HotspotHelperSetup.exe"
+            helperSetup.StartInfo.Arguments = params
+            helperSetup.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
+            helperSetup.StartInfo.CreateNoWindow = True
+            helperSetup.EnableRaisingEvents = True
+            helperSetup.Start()
+            helperSetup.WaitForExit()
+            helperSetup.Close()
 
             BeginInvoke(Sub() XtraProgressBar2.BarValue = CInt(XtraProgressBar2.BarMax * 0.58))
             BeginInvoke(Sub() XtraProgressBar1.BarValue = CInt(XtraProgressBar1.BarValue + XtraProgressBar1.BarValue * 0.18))
@@ -699,9 +699,9 @@ Public Class Install
         'information files in zip
         Dim currentEntry As ZipEntry
         Dim theDirArray() As String
-        Dim continue1 As Integer
+        Dim partIndex As Integer
         Dim progressCounter As Integer
-        Dim DoubleLine As String = ""
+        Dim entryFolder As String = ""
         Dim objStream As FileStream
 
         'initialise array
@@ -742,8 +742,8 @@ Public Class Install
                 'create folders if not existing
                 'copy file
                 Dim theDir As String = Folder
-                For continue1 = 0 To theDirArray.Length - 2
-                    theDir += theDirArray(continue1)
+                For partIndex = 0 To theDirArray.Length - 2
+                    theDir += theDirArray(partIndex)
                     If Not theDir.EndsWith("\") Then theDir &= "\"
                     If Not System.IO.Directory.Exists(theDir) Then
                         'Create the folder
@@ -758,22 +758,22 @@ Public Class Install
                     End Try
                 End If
 
-                Dim tmp() As Object = Entry.Split("/")
+                Dim entryParts() As Object = Entry.Split("/")
 
-                For continue1 = 0 To tmp.Length - 2
-                    If continue1 = 0 Then
-                        DoubleLine &= tmp(continue1)
+                For partIndex = 0 To entryParts.Length - 2
+                    If partIndex = 0 Then
+                        entryFolder &= entryParts(partIndex)
                     Else
-                        DoubleLine &= "\" & tmp(continue1)
+                        entryFolder &= "\" & entryParts(partIndex)
                     End If
 
-                    BeginInvoke(Sub() Label2.Text = "Expanding: " & tmp(tmp.Length - 1))
-                    If Not System.IO.Directory.Exists(Folder & DoubleLine) Then
+                    BeginInvoke(Sub() Label2.Text = "Expanding: " & entryParts(entryParts.Length - 1))
+                    If Not System.IO.Directory.Exists(Folder & entryFolder) Then
                         'Create the folder
-                        IO.Directory.CreateDirectory(Folder & DoubleLine)
+                        IO.Directory.CreateDirectory(Folder & entryFolder)
                     End If
-                Next 'continue1
-                DoubleLine = ""
+                Next 'partIndex
+                entryFolder = ""
                 'the file might have already been deleted
                 objStream = File.Create(Folder & Entry)
 
@@ -828,28 +828,28 @@ Public Class Install
 
         'encrypt the offline db
         Try
-            Dim java2 As New Process
-            java2.StartInfo.Arguments = "offline.db"
-            java2.StartInfo.FileName = OfflineLocation & "\cgi-bin\jwEncryptDB.exe"
-            java2.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-            java2.StartInfo.CreateNoWindow = True
-            java2.StartInfo.WorkingDirectory = OfflineLocation & "\cgi-bin"
-            java2.Start()
-            java2.WaitForExit()
+            Dim encryptDB As New Process
+            encryptDB.StartInfo.Arguments = "offline.db"
+            encryptDB.StartInfo.FileName = OfflineLocation & "\cgi-bin\jwEncryptDB.exe"
+            encryptDB.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
+            encryptDB.StartInfo.CreateNoWindow = True
+            encryptDB.StartInfo.WorkingDirectory = OfflineLocation & "\cgi-bin"
+            encryptDB.Start()
+            encryptDB.WaitForExit()
         Catch exEncryptDB As Exception
 
         End Try
 
         'encrypt the updatepref
         Try
-            Dim java2 As New Process
-            java2.StartInfo.Arguments = "updatepref.db"
-            java2.StartInfo.FileName = OfflineLocation & "\cgi-bin\jwEncryptDB.exe"
-            java2.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-            java2.StartInfo.CreateNoWindow = True
-            java2.StartInfo.WorkingDirectory = OfflineLocation & "\cgi-bin"
-            java2.Start()
-            java2.WaitForExit()
+            Dim encryptPref As New Process
+            encryptPref.StartInfo.Arguments = "updatepref.db"
+            encryptPref.StartInfo.FileName = OfflineLocation & "\cgi-bin\jwEncryptDB.exe"
+            encryptPref.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
+            encryptPref.StartInfo.CreateNoWindow = True
+            encryptPref.StartInfo.WorkingDirectory = OfflineLocation & "\cgi-bin"
+            encryptPref.Start()
+            encryptPref.WaitForExit()
         Catch exEncryptPref As Exception
 
         End Try
@@ -860,11 +860,11 @@ Public Class Install
         'check for running jwFinderSvc
         If Not CheckRunningProcess("jwFinderSvc") Then
             Try
-                Dim java2 As New Process
-                java2.StartInfo.FileName = OfflineLocation & "\jwFinderSvc.exe"
-                java2.StartInfo.WindowStyle = ProcessWindowStyle.Normal
-                java2.StartInfo.WorkingDirectory = OfflineLocation
-                java2.Start()
+                Dim finder As New Process
+                finder.StartInfo.FileName = OfflineLocation & "\jwFinderSvc.exe"
+                finder.StartInfo.WindowStyle = ProcessWindowStyle.Normal
+                finder.StartInfo.WorkingDirectory = OfflineLocation
+                finder.Start()
             Catch exJwFinder As Exception
 
             End Try
@@ -947,17 +947,17 @@ Public Class Install
         psInfo.UseShellExecute = False
 
         ' start the new process
-        Dim java As Process = System.Diagnostics.Process.Start(psInfo)
+        Dim toolbarSetup As Process = System.Diagnostics.Process.Start(psInfo)
         ' Get the output stream
-        Dim reader As StreamReader = java.StandardOutput
+        Dim reader As StreamReader = toolbarSetup.StandardOutput
         ' Read in the background, so that a full pipe never holds the toolbar installer up.
         reader.ReadToEndAsync()
 
         BeginInvoke(Sub() XtraProgressBar2.BarValue = XtraProgressBar2.BarMax)
         BeginInvoke(Sub() XtraProgressBar1.BarValue = XtraProgressBar1.BarMax * 0.96)
-        java.WaitForExit(15000)
+        toolbarSetup.WaitForExit(15000)
 
-        If java.HasExited Then
+        If toolbarSetup.HasExited Then
             BeginInvoke(Sub() XtraProgressBar1.BarValue = XtraProgressBar1.BarMax * 0.98)
             Try
                 BeginInvoke(Sub() XtraProgressBar1.BarValue = XtraProgressBar1.BarMax * 0.99)

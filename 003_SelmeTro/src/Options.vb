@@ -437,13 +437,13 @@ Public Class Options
 
     ''' <summary>
     ''' Each line of InstallerCountries.txt is read as "id|country". The EU and WW rows are inserted
-    ''' right after the first file row, so they appear second and third in the list. IsEuropean goes
+    ''' right after the first file row, so they appear second and third in the list. AddedRows goes
     ''' from 0 to 2, which limits that insertion to a single time. An empty file adds neither row. A
     ''' line without "|" throws on temp(1), and loading ends at that line.
     ''' </summary>
     Public Sub GetCountries()
         Try
-            Dim IsEuropean As Integer = 0
+            Dim AddedRows As Integer = 0
 
             Using objFile2 As System.IO.StreamReader = System.IO.File.OpenText(MainForm.InstallerLocation & "\InstallerCountries.txt")
                 While objFile2.Peek <> -1
@@ -455,18 +455,18 @@ Public Class Options
                     newrow.Item("id") = temp(0)
                     newrow.Item("country") = temp(1)
                     DataTable1.Rows.Add(newrow)
-                    If IsEuropean = 0 Then
+                    If AddedRows = 0 Then
                         Dim newrow2 As DataRow = DataTable1.NewRow
                         newrow2.Item("id") = "EU"
                         newrow2.Item("country") = "European Union"
                         DataTable1.Rows.Add(newrow2)
-                        IsEuropean = IsEuropean + 1
+                        AddedRows = AddedRows + 1
 
                         Dim newrow3 As DataRow = DataTable1.NewRow
                         newrow3.Item("id") = "WW"
                         newrow3.Item("country") = "All Countries"
                         DataTable1.Rows.Add(newrow3)
-                        IsEuropean = IsEuropean + 1
+                        AddedRows = AddedRows + 1
                     End If
 
                 End While
