@@ -294,8 +294,6 @@ Public Class Service1
                     Column = FoundSplit(3).Split(strSplit)
                     WiFiHelperInfo = "http://localhost:" + Column(1).Trim + "/cgi-bin/landing.html"
                 End If
-            Else
-                UserConneced = UserConneced
             End If
             JavascriptFile = "var WiFiInfoArray = new Array();" + ControlChars.Cr
             JavascriptFile = JavascriptFile + "WiFiInfoArray[0] = ''" + ";" + ControlChars.Cr
