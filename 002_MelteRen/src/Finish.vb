@@ -74,9 +74,9 @@ Public Class Finish
                 ' Message and sender are URL-encoded because SendMail puts them into a query
                 ' string.
                 SendMail(HttpUtility.UrlEncode(TextBox1.Text & Environment.NewLine _
-                                                      & Environment.NewLine _
-                                                      & "-------------------------------------------------------" & Environment.NewLine _
-                                                      & userData), HttpUtility.UrlEncode(userNameV))
+                                               & Environment.NewLine _
+                                               & "-------------------------------------------------------" & Environment.NewLine _
+                                               & userData), HttpUtility.UrlEncode(userNameV))
             Catch ex As Exception
                 ex = Nothing
             End Try
